@@ -476,7 +476,7 @@ Partial Friend Class FrmMain
                     Exit Sub
                 End If
                 lblFX3EEPROMProg.Text = "Programming..."
-                If SPILocationProgramFromFile(FX3FirmwareInM25P80, pgsSPIFlashUpdate, txtFX3Firmware.Text) Then
+                If SPILocationProgramFromFile(CommandBuilder.FX3FirmwareInM25P80, pgsSPIFlashUpdate, txtFX3Firmware.Text) Then
                 Else
                     Exit Sub
                 End If

@@ -268,7 +268,7 @@ Partial Friend Class FrmMain
 
             Dim objfrmLogin As New frmLogin
 
-            If GetMac(SERVER_IP) <> SERVER_MAC Then
+            If GetMac(My.Settings.ServerIP) <> SERVER_MAC Then
                 Me.Hide()
                 objfrmLogin.Show()
 
@@ -282,6 +282,7 @@ Partial Friend Class FrmMain
                         objfrmLogin.Close()
 
                         Me.Close()
+                        Exit Sub
                     End If
 
                 End While
