@@ -481,7 +481,7 @@ Partial Class FrmMain
 
     End Sub
 
-    Private Sub btnShare2UBinBrowse_Click(sender As Object, e As EventArgs)
+    Private Sub btnShare2UBinBrowse_Click(sender As Object, e As EventArgs) Handles btnShare2UBinBrowse.Click
         Dim o As New OpenFileDialog
 
         o.Title = "Select flash file to program"

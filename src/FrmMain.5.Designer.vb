@@ -43,6 +43,7 @@ Partial Class FrmMain
     Friend WithEvents txtCAM300Bin As System.Windows.Forms.TextBox
     Friend WithEvents btnCAM300BinBrowse As System.Windows.Forms.Button
     Friend WithEvents txtShare2UBin As System.Windows.Forms.TextBox
+    Friend WithEvents btnShare2UBinBrowse As System.Windows.Forms.Button
     Friend WithEvents txtDescriptor As System.Windows.Forms.TextBox
     Friend WithEvents btnSetDescriptor As System.Windows.Forms.Button
     Friend WithEvents btnGetDescriptor As System.Windows.Forms.Button

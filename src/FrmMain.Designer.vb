@@ -317,6 +317,7 @@ Partial Class FrmMain
         Me.btnShare2BinBrowse = New System.Windows.Forms.Button()
         Me.cbxSHARE2U = New System.Windows.Forms.CheckBox()
         Me.txtShare2UBin = New System.Windows.Forms.TextBox()
+        Me.btnShare2UBinBrowse = New System.Windows.Forms.Button()
         Me.cbxCAM300 = New System.Windows.Forms.CheckBox()
         Me.txtCAM300Bin = New System.Windows.Forms.TextBox()
         Me.btnCAM300BinBrowse = New System.Windows.Forms.Button()
@@ -2864,6 +2865,7 @@ Partial Class FrmMain
         Me.GroupBox13.Controls.Add(Me.btnShare2BinBrowse)
         Me.GroupBox13.Controls.Add(Me.cbxSHARE2U)
         Me.GroupBox13.Controls.Add(Me.txtShare2UBin)
+        Me.GroupBox13.Controls.Add(Me.btnShare2UBinBrowse)
         Me.GroupBox13.Controls.Add(Me.cbxCAM300)
         Me.GroupBox13.Controls.Add(Me.txtCAM300Bin)
         Me.GroupBox13.Controls.Add(Me.btnCAM300BinBrowse)
@@ -3066,6 +3068,15 @@ Partial Class FrmMain
         Me.txtShare2UBin.ReadOnly = True
         Me.txtShare2UBin.Size = New System.Drawing.Size(490, 20)
         Me.txtShare2UBin.TabIndex = 20
+        '
+        'btnShare2UBinBrowse
+        '
+        Me.btnShare2UBinBrowse.Location = New System.Drawing.Point(600, 177)
+        Me.btnShare2UBinBrowse.Name = "btnShare2UBinBrowse"
+        Me.btnShare2UBinBrowse.Size = New System.Drawing.Size(36, 23)
+        Me.btnShare2UBinBrowse.TabIndex = 20
+        Me.btnShare2UBinBrowse.Text = "..."
+        Me.btnShare2UBinBrowse.UseVisualStyleBackColor = True
         '
         'cbxCAM300
         '
