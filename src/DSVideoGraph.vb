@@ -484,25 +484,7 @@ Namespace GENIE1080P
         ''' Stops the graph and releases its objects. Each field is set to Nothing, so a second call does nothing.
         ''' </summary>
         Public Sub closeinterfaces()
-            _VideoSourceFilterName = ""
-            RaiseEvent OnGraphBuilded(Me, False)
-            'If there might be in preview then stop
-            If Not Me.MediaControl Is Nothing Then
-                Me.MediaControl.StopWhenReady()
-            End If
-            Me.CurrentState = PlayState.Stopped
-            If Not Me.MediaEventEx Is Nothing Then
-                ' Relinquish ownership (IMPORTANT!)
-                Me.MediaEventEx.SetNotifyWindow(IntPtr.Zero, WM_GRAPHNOTIFY, IntPtr.Zero)
-            End If
-            If Not Me.VideoWindow Is Nothing Then
-                Me.VideoWindow.put_Visible(DirectShowLib.OABool.False)
-                Me.VideoWindow.put_Owner(IntPtr.Zero)
-            End If
-            If Not Me.rot Is Nothing Then
-                Me.rot.Dispose()
-                Me.rot = Nothing
-            End If
+            Call DisconnectTheGraph()
 
             ' A cast shares the wrapper of its object, so only the objects themselves are released.
             Me.MediaControl = Nothing
