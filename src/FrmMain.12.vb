@@ -674,7 +674,7 @@ Partial Friend Class FrmMain
 
                 Loop While f <= Cap.MaxFrameRate
 
-                If f <> Cap.MaxFrameRate Then
+                If cbxFrameRate.Items(cbxFrameRate.Items.Count - 1) <> Cap.MaxFrameRate Then
                     cbxFrameRate.Items.Add(Cap.MaxFrameRate)
                 End If
 
@@ -704,7 +704,7 @@ Partial Friend Class FrmMain
 
                 Loop While f <= Cap.MaxFrameRate
 
-                If f <> Cap.MaxFrameRate Then
+                If cbxFrameRate2.Items(cbxFrameRate2.Items.Count - 1) <> Cap.MaxFrameRate Then
                     cbxFrameRate2.Items.Add(Cap.MaxFrameRate)
                 End If
 

@@ -54,7 +54,7 @@ Partial Friend Class FrmMain
 
         For i As Integer = 0 To 255
 
-            TexttoSave(i) = String.Format("{0:X2} : {1:X2}", i, TexttoSave(i))
+            TexttoSave(i) = String.Format("{0:X2} : {1:X2}", i, CByte(TexttoSave(i)))
         Next
 
         Dim myArray() As String = TexttoSave

@@ -90,9 +90,9 @@ Friend Class App
         Return Ui(Function() Form.RichTextBox1.Text)
     End Function
 
-    Public Shared Function ClearLog() As String
-        Return Ui(Function() Form.RichTextBox1.Text = "")
-    End Function
+    Public Shared Sub ClearLog()
+        Ui(Sub() Form.RichTextBox1.Text = "")
+    End Sub
 
     Public Shared Function TempFile(name As String, Optional data As Byte() = Nothing) As String
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "usb3debugger-tests")

@@ -100,7 +100,8 @@ Public Class CyFX3Device
 
     ''' <summary>
     ''' RAM: the bootloader runs the image; the boot programmer image re-enumerates as PID 4720, any other image is the
-    ''' module firmware. SPIFLASH: the boot programmer erases the sectors the image covers and writes it from address 0.
+    ''' module firmware. SPIFLASH: the boot programmer erases the sectors the image covers, writes it from address 0 and
+    ''' resets the FX3, which boots from the flash.
     ''' </summary>
     Public Function DownloadFw(ByVal fileName As String, ByVal media As FX3_FWDWNLOAD_MEDIA_TYPE) As FX3_FWDWNLOAD_ERROR_CODE
         Dim image As Byte() = ReadImage(fileName)
@@ -126,6 +127,7 @@ Public Class CyFX3Device
             flash(i) = &HFF
         Next
         Buffer.BlockCopy(image, 0, flash, 0, image.Length)
+        fx3.Reset()
         Return FX3_FWDWNLOAD_ERROR_CODE.SUCCESS
     End Function
 

@@ -67,20 +67,22 @@ Namespace ModuleStandIn
                     Case 9, Is >= 32
                         _line.Append(ChrW(b))
                         If _echo Then Send(b)
+                    Case Else ' other control characters (STX, NUL, ...) echo as ^X, as a tty with echoctl shows them
+                        If _echo Then Send("^" & ChrW(64 + b))
                 End Select
             Next
         End Sub
 
         ''' <summary>
         ''' Takes at most max bytes of what the board sent: the whole lines and prompts that fit, so that a line is not
-        ''' cut in two unless it is longer than max.
+        ''' cut in two unless it is longer than max; such a line fills up the rest of the read.
         ''' </summary>
         Public Function Read(max As Integer) As Byte()
             Dim count As Long = 0
             While _ends.Count > 0 AndAlso _ends.Peek() - _taken <= max
                 count = _ends.Dequeue() - _taken
             End While
-            If count = 0 Then count = Math.Min(max, _output.Count)
+            If count = 0 OrElse If(_ends.Count > 0, _ends.Peek(), _sent) - _taken - count > max Then count = Math.Min(max, _output.Count)
             Dim bytes(CInt(count) - 1) As Byte
             For i As Integer = 0 To bytes.Length - 1
                 bytes(i) = _output.Dequeue()
