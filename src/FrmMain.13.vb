@@ -403,7 +403,7 @@ Partial Friend Class FrmMain
                 lblFPGAUpdateProg.Text = "Programming..."
                 Dim start As ULong = Time.GetTickCount()
                 If ProgramSPIEEPROMFromFile(pgsSPIFPGAUpdate, fd.FileName) Then
-                    MsgBox(String.Format("FPGA bitstream Programmed in {0} seconds!", Time.GetTickCount() - start))
+                    MsgBox(String.Format("FPGA bitstream Programmed in {0} seconds!", (Time.GetTickCount() - start) / 1000))
                 End If
             Else
                 Exit Sub

@@ -18,26 +18,6 @@ Public Class BootJobTests
         Return Image
     End Function
 
-    ''' <summary>
-    ''' Runs body with CyBootProgrammer.img beside the executable, where the program loads it from. Under the test
-    ''' runner the executable is the runner, so the file the build put beside the program is placed there for the
-    ''' test, as the user places Cypress's file, and taken away after.
-    ''' </summary>
-    Private Shared Sub WithBootProgrammer(body As Action)
-        Dim placed = BootProgrammerBesideExecutable()
-        Dim owned = Not IO.File.Exists(placed)
-        If owned Then IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(USB3Debugger.FrmMain).Assembly.Location), "CyBootProgrammer.img"), placed)
-        Try
-            body()
-        Finally
-            If owned Then IO.File.Delete(placed)
-        End Try
-    End Sub
-
-    Private Shared Function BootProgrammerBesideExecutable() As String
-        Return IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), "CyBootProgrammer.img")
-    End Function
-
     Private Shared Function Tree() As List(Of String)
         Return App.Ui(Function() App.Form.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text).ToList())
     End Function
@@ -86,11 +66,9 @@ Public Class BootJobTests
 
     ''' <summary>The dumped firmware written to the flash through the boot programmer; the module boots it.</summary>
     Private Shared Sub ProgramFirmwareBack()
-        WithBootProgrammer(Sub()
-                               SelectDevice()
-                               App.Files.Enqueue(Firmware())
-                               App.Click(App.Form.btnProgramSPIImage)
-                           End Sub)
+        SelectDevice()
+        App.Files.Enqueue(Firmware())
+        App.Click(App.Form.btnProgramSPIImage)
         Assert.Equal("Programming of SPI FLASH Succeeded", Progress())
         Assert.Empty(Tree())
         Reconnect()
@@ -150,11 +128,9 @@ Public Class BootJobTests
         Dim f = App.Connected()
         Dim fw = Firmware()
         ToBootloader()
-        WithBootProgrammer(Sub()
-                               SelectDevice()
-                               App.Files.Enqueue(fw)
-                               ClickMenu(f.ToolStripMenuItem2)
-                           End Sub)
+        SelectDevice()
+        App.Files.Enqueue(fw)
+        ClickMenu(f.ToolStripMenuItem2)
         Assert.Equal("Programming of SPI FLASH Succeeded", Progress())
         Assert.Empty(Tree())
         Reconnect()
@@ -172,7 +148,7 @@ Public Class BootJobTests
         Assert.Equal(fw, App.Ui(Function() f.txtShare2Bin.Text))
         App.Click(f.cbxSHARE2)
         Try
-            WithBootProgrammer(Sub() App.Click(f.btnBootProgram))
+            App.Click(f.btnBootProgram)
         Finally
             App.Click(f.cbxSHARE2)
         End Try
@@ -203,7 +179,7 @@ Public Class BootJobTests
         App.Click(f.btnProgramRAMImage)
         Assert.Equal({"Select an Cypress USB device in the device tree."}, App.Messages)
         ' Without CyBootProgrammer.img beside the executable nothing is loaded.
-        Dim placed = BootProgrammerBesideExecutable()
+        Dim placed = IO.Path.Combine(IO.Path.GetDirectoryName(Application.ExecutablePath), "CyBootProgrammer.img")
         If IO.File.Exists(placed) Then IO.File.Move(placed, placed & ".away")
         Try
             SelectDevice()

@@ -175,21 +175,7 @@ Public Class ModuleJobTests
     <Fact>
     Public Sub FlashModuleSendsTheInstallScripts()
         Dim f = App.Connected()
-        ' The scripts the build put beside the program are placed where the running program looks for them (under
-        ' the test runner, the runner's folder) and taken away after.
-        Dim placed As New List(Of String)
-        Dim folder = New Microsoft.VisualBasic.ApplicationServices.ApplicationBase().Info.DirectoryPath
-        For Each script In {"install_yocto.sh", "install_yocto_emmc.sh"}
-            If Not IO.File.Exists(IO.Path.Combine(folder, script)) Then
-                IO.File.Copy(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(USB3Debugger.FrmMain).Assembly.Location), script), IO.Path.Combine(folder, script))
-                placed.Add(IO.Path.Combine(folder, script))
-            End If
-        Next
-        Try
-            App.Click(f.btnFlashModule)
-        Finally
-            placed.ForEach(AddressOf IO.File.Delete)
-        End Try
+        App.Click(f.btnFlashModule)
         Dim done = Assert.Single(App.Messages)
         Dim seconds = Regex.Match(done, "^Device flashed successfully in ([\d.]+) seconds\.")
         Assert.True(seconds.Success, done)
@@ -267,6 +253,8 @@ Public Class ModuleJobTests
     Private Shared Function FlashByte(f As USB3Debugger.FrmMain, address As String) As String
         App.Ui(Sub() f.txtFlashAddress.Text = address)
         App.Click(f.btnGetFlashValue)
+        ' Program entire flash reads this box as a decimal number.
+        App.Ui(Sub() f.txtFlashAddress.Text = "0")
         Return App.Ui(Function() f.txtFlashValue.Text)
     End Function
 

@@ -274,6 +274,8 @@ Public Class RegisterJobTests
     Friend Shared Function FlashByte(f As USB3Debugger.FrmMain, address As String) As String
         Type(f, f.txtFlashAddress, address)
         App.Click(f.btnGetFlashValue)
+        ' Program entire flash reads this box as a decimal number.
+        Type(f, f.txtFlashAddress, "0")
         Return App.Ui(Function() f.txtFlashValue.Text)
     End Function
 
@@ -281,6 +283,7 @@ Public Class RegisterJobTests
         Type(f, f.txtFlashAddress, address)
         Type(f, f.txtFlashValue, value)
         App.Click(f.btnSetFlashValue)
+        Type(f, f.txtFlashAddress, "0")
     End Sub
 
     Friend Shared Function GetFX3(f As USB3Debugger.FrmMain, register As String) As String
