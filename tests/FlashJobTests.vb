@@ -119,7 +119,7 @@ Public Class FlashJobTests
         Assert.Equal(&HFF, FlashByte(firmware.Length + 1))
     End Sub
 
-    <Fact(Skip:="about 10 minutes under Mono: each progress step repaints synchronously")>
+    <Fact>
     Public Sub FpgaRegionProgramVerifyDumpErase()
         Dim f = App.Connected()
         SavedFlash()
@@ -168,7 +168,7 @@ Public Class FlashJobTests
         Assert.Equal({"EDID Verified!"}, Run(f.btnVerifyEDID, dump))
     End Sub
 
-    <Fact(Skip:="about 10 minutes under Mono: each progress step repaints synchronously")>
+    <Fact>
     Public Sub WholeFlashSaveAndProgram()
         Dim f = App.Connected()
         Dim s = SavedFlash()
@@ -276,7 +276,7 @@ Public Class FlashJobTests
         Next
     End Sub
 
-    <Fact(Skip:="about 10 minutes under Mono: each progress step repaints synchronously")>
+    <Fact>
     Public Sub ProgramBlankDevice()
         Dim f = App.Connected()
         Dim files = {App.TempFile("fj-blank-fx3.img", Saved(0, &H30000)), App.TempFile("fj-blank-fpga.bin", SavedBitstream()),
