@@ -621,6 +621,12 @@ Partial Friend Class FrmMain
             End If
             lblEDIDVersion.Text = AVersY
 
+            ' USB PHY and link error counters
+            If (isDevicePresent()) Then
+                DisplayPhyErrors()
+                DisplayLinkErrors()
+            End If
+
             ' While this box is checked the FX3 is reset on every tick.
             If cbxResetLoop.Checked Then
                 ResetFX3()

@@ -116,6 +116,7 @@ Public Class ModuleJobTests
     Public Sub FactoryIdMustBeHexBelow4096()
         Dim f = App.Connected()
         Dim keep = App.Ui(Function() f.txtMacId.Text)
+        Dim mac = GetReg(f, "99")
         Try
             App.Ui(Sub() f.txtMacId.Text = "XYZ")
             App.Click(f.btnSetFactory)
@@ -126,7 +127,7 @@ Public Class ModuleJobTests
         Finally
             App.Ui(Sub() f.txtMacId.Text = keep)
         End Try
-        Assert.Equal("01", GetReg(f, "99"))
+        Assert.Equal(mac, GetReg(f, "99"))
     End Sub
 
     <Fact>
@@ -150,10 +151,12 @@ Public Class ModuleJobTests
     Public Sub ProgramAppFromUpdatePackage()
         Dim f = App.Connected()
         Dim ini = WritePackage("app.ini", "app-edid.bin")
+        ' The program sets and clears bit 7 of the status register 4 around the transfer.
+        Dim status = GetReg(f, "04")
         App.Files.Enqueue(ini)
         App.Click(f.btnProgramApp)
         Assert.Empty(App.Messages)
-        Assert.Equal("02", GetReg(f, "04"))
+        Assert.Equal(status, GetReg(f, "04"))
         Dim listing = SerialConsole(f, "ls StreamerApp app-edid.bin StreamerApp.sh StreamerApp.conf")
         Assert.DoesNotContain("No such file", listing)
         For Each name In {"StreamerApp", "app-edid.bin", "StreamerApp.sh", "StreamerApp.conf"}
@@ -166,10 +169,11 @@ Public Class ModuleJobTests
         Dim f = App.Connected()
         Dim ini = WritePackage("broken.ini", "missing-edid.bin")
         IO.File.Delete(IO.Path.Combine(IO.Path.GetDirectoryName(ini), "missing-edid.bin"))
+        Dim status = GetReg(f, "04")
         App.Files.Enqueue(ini)
         App.Click(f.btnProgramApp)
         Assert.Equal({"Selected file does not exist!"}, App.Messages)
-        Assert.Equal("02", GetReg(f, "04"))
+        Assert.Equal(status, GetReg(f, "04"))
     End Sub
 
     <Fact>

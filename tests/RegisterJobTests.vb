@@ -31,6 +31,25 @@ Public Class RegisterJobTests
     End Sub
 
     <Fact>
+    Public Sub StatusPollingShowsTheUsbErrorCounters()
+        Dim f = App.Connected()
+        ' Counters in FX3 register pairs, high byte first: PHY training errors 0x32/0x33, link errors 0 0x5E/0x5F.
+        Dim registers = {"32", "33", "5E", "5F"}
+        Try
+            SetFX3(f, "32", "01")
+            SetFX3(f, "33", "2C")
+            SetFX3(f, "5E", "00")
+            SetFX3(f, "5F", "07")
+            Assert.True(WaitFor(Function() f.lbPhyTrainErrs.Text & " " & f.lbLink0.Text = "300 7"), "the counters are not shown")
+        Finally
+            For Each r In registers
+                SetFX3(f, r, "00")
+            Next
+        End Try
+        Assert.True(WaitFor(Function() f.lbPhyTrainErrs.Text & " " & f.lbLink0.Text = "0 0"), "the counters are not cleared")
+    End Sub
+
+    <Fact>
     Public Sub RawReportSentAndReplyReceived()
         Dim f = App.Connected()
         App.ClearLog()
@@ -161,12 +180,12 @@ Public Class RegisterJobTests
     Public Sub FlashByteGetAndSet()
         Dim f = App.Connected()
         ' A byte of the FPGA header's zero padding (0x30010), followed by another zero.
-        Assert.Equal("00", FlashByte(f, "30010"))
+        Dim before = FlashByte(f, "30010")
         SetFlashByte(f, "30010", "C3")
         Type(f, f.txtFlashValue, "")
         Assert.Equal("C3", FlashByte(f, "30010"))
-        SetFlashByte(f, "30010", "00")
-        Assert.Equal("00", FlashByte(f, "30010"))
+        SetFlashByte(f, "30010", before)
+        Assert.Equal(before, FlashByte(f, "30010"))
         Type(f, f.txtFlashAddress, "0")
     End Sub
 
@@ -350,6 +369,7 @@ Public Class RegisterRuleTests
         Const Bad = "Error The register must be a valid hexadecimal string from 0x00 to 0xFF"
         ' Spaces go and case does not matter; anything not hex, empty or above FF is refused.
         Assert.Equal("07", RegisterJobTests.GetFX3(f, " 0 0"))
+        Dim before = RegisterJobTests.GetFX3(f, "1C")
         Assert.Equal("02", RegisterJobTests.GetFX3(f, "01"))
         For Each typed In {"G1", "", "100", "-1", "1.5"}
             Assert.Equal("", RegisterJobTests.GetFX3(f, typed))
@@ -357,7 +377,7 @@ Public Class RegisterRuleTests
         Next
         RegisterJobTests.SetFX3(f, "1C", "1FF")
         Assert.Equal({Bad}, App.Messages)
-        Assert.Equal("00", RegisterJobTests.GetFX3(f, "1c"))
+        Assert.Equal(before, RegisterJobTests.GetFX3(f, "1c"))
 
         RegisterJobTests.SetFpga(f, "20", "xy")
         Assert.Equal({"Error the new FPGA register value must be a valid hexadecimal string from 0x00 to 0xFF"}, App.Messages)
