@@ -27,7 +27,7 @@ Public Class BootJobTests
     End Function
 
     ''' <summary>The user brings the tree's tab forward and clicks the first device.</summary>
-    Private Shared Sub SelectDevice()
+    Friend Shared Sub SelectDevice()
         App.Ui(Sub()
                    Dim p = App.Form.TreeView1.Parent
                    While p IsNot Nothing

@@ -23,10 +23,7 @@ Public Class FlashJobTests
 
     ''' <summary>One flash byte as the Get button of the flash group shows it.</summary>
     Private Shared Function FlashByte(address As Integer) As Byte
-        App.Ui(Sub() App.Form.txtFlashAddress.Text = address.ToString("X"))
-        App.Click(App.Form.btnGetFlashValue)
-        App.Ui(Sub() App.Form.txtFlashAddress.Text = "0")
-        Return Convert.ToByte(App.Ui(Function() App.Form.txtFlashValue.Text), 16)
+        Return Convert.ToByte(RegisterJobTests.FlashByte(App.Form, address.ToString("X")), 16)
     End Function
 
     Private Shared Function FlashBytes(address As Integer, count As Integer) As Byte()
@@ -34,12 +31,7 @@ Public Class FlashJobTests
     End Function
 
     Private Shared Sub SetFlashByte(address As Integer, value As Byte)
-        App.Ui(Sub()
-                   App.Form.txtFlashAddress.Text = address.ToString("X")
-                   App.Form.txtFlashValue.Text = value.ToString("X2")
-               End Sub)
-        App.Click(App.Form.btnSetFlashValue)
-        App.Ui(Sub() App.Form.txtFlashAddress.Text = "0")
+        RegisterJobTests.SetFlashByte(App.Form, address.ToString("X"), value.ToString("X2"))
     End Sub
 
     ''' <summary>Bytes below 0x80 (the program finds the end of its files through a text decoder).</summary>
@@ -194,24 +186,13 @@ Public Class FlashJobTests
         Assert.Equal(&HFF, FlashByte(&H2FFFF))
     End Sub
 
-    Private Shared Function FpgaConfig(register As String, Optional value As String = Nothing) As String
-        App.Ui(Sub() App.Form.txtFPGARegister.Text = register)
-        If value Is Nothing Then
-            App.Click(App.Form.btnGetFPGA)
-        Else
-            App.Ui(Sub() App.Form.txtFPGAValue.Text = value)
-            App.Click(App.Form.btnSetFPGA)
-        End If
-        Return App.Ui(Function() App.Form.txtFPGAValue.Text)
-    End Function
-
     <Fact>
     Public Sub ShaKeyProgramAndVerify()
         Dim f = App.Connected()
-        FpgaConfig("01", "5A")
+        RegisterJobTests.SetFpga(f, "01", "5A")
         Assert.Empty(Run(f.btnProgramSHA))
         ' The key sequence ends in a reset of the module, whose FPGA starts again from the flash.
-        Assert.Equal("00", FpgaConfig("01"))
+        Assert.Equal("00", RegisterJobTests.GetFpga(f, "01"))
         Assert.Equal({"SHA OK!"}, Run(f.btnVerifySHA))
         App.Connected()
     End Sub

@@ -1,6 +1,5 @@
 Imports System.Text.RegularExpressions
 Imports System.Threading
-Imports System.Windows.Forms
 
 ''' <summary>
 ''' Jobs 23-30: reset and bootloader, video mixer, factory settings, clock, streamer application,
@@ -11,17 +10,17 @@ Public Class ModuleJobTests
     <Fact>
     Public Sub ResetFX3AndResetLoop()
         Dim f = App.Connected()
-        SetReg(f, "19", "5A")
-        Assert.Equal("5A", GetReg(f, "19"))
+        RegisterJobTests.SetFX3(f, "19", "5A")
+        Assert.Equal("5A", RegisterJobTests.GetFX3(f, "19"))
         App.Click(f.btnResetFX3)
         Assert.Equal("2997-0F SYRILIA SHARE2", App.Ui(Function() f.lblVendorPRoductID.Text))
-        Assert.Equal("00", GetReg(f, "19"))
+        Assert.Equal("00", RegisterJobTests.GetFX3(f, "19"))
 
         ' With the loop box checked, Timer2 resets the FX3 on its tick.
-        SetReg(f, "19", "5A")
+        RegisterJobTests.SetFX3(f, "19", "5A")
         App.Click(f.cbxResetLoop)
         Try
-            Assert.True(WaitFor(Function() GetReg(f, "19") = "00"), "the reset loop did not reset")
+            Assert.True(WaitFor(Function() RegisterJobTests.GetFX3(f, "19") = "00"), "the reset loop did not reset")
         Finally
             App.Click(f.cbxResetLoop)
         End Try
@@ -46,14 +45,7 @@ Public Class ModuleJobTests
         App.Click(f.btnPutInBootloader)
         Assert.Equal("Not connected!", App.Ui(Function() f.lblVendorPRoductID.Text), ignoreCase:=True)
         ' The user brings the boot tab forward and selects the bootloader in the device tree.
-        App.Ui(Sub()
-                   Dim page = CType(f.TreeView1.Parent, Control)
-                   While TypeOf page IsNot TabPage
-                       page = page.Parent
-                   End While
-                   CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
-                   f.TreeView1.SelectedNode = f.TreeView1.Nodes(0)
-               End Sub)
+        BootJobTests.SelectDevice()
         Assert.Contains("ProductID=""00F3""", App.Ui(Function() f.DescText.Text))
 
         ' The firmware runs from RAM and is then programmed back into the flash over HID.
@@ -76,7 +68,7 @@ Public Class ModuleJobTests
     Public Sub VideoMixerLayoutSwapSaveAndErase()
         Dim f = App.Connected()
         App.Click(f.btnSideBySide)
-        Assert.Equal("02", GetReg(f, "78"))
+        Assert.Equal("02", RegisterJobTests.GetFX3(f, "78"))
         Assert.True(WaitFor(Function() App.Ui(Function() f.lbyTopPip0.Text & " " & f.lbxTopPip1.Text) = "270 960"), "the side by side windows are not shown")
         App.Click(f.btnSwap)
         Assert.True(WaitFor(Function() App.Ui(Function() f.lbxTopPip0.Text & " " & f.lbxTopPip1.Text) = "960 0"), "the windows were not swapped")
@@ -84,11 +76,11 @@ Public Class ModuleJobTests
         ' A saved layout comes back after a reset; an erased one gives way to the default layout 7.
         App.Click(f.btnSaveConfig)
         App.Click(f.btnResetFX3)
-        Assert.Equal("02", GetReg(f, "78"))
+        Assert.Equal("02", RegisterJobTests.GetFX3(f, "78"))
         Assert.Equal("0", App.Ui(Function() f.lbxTopPip1.Text))
         App.Click(f.btnEraseConfig)
         App.Click(f.btnResetFX3)
-        Assert.Equal("07", GetReg(f, "78"))
+        Assert.Equal("07", RegisterJobTests.GetFX3(f, "78"))
     End Sub
 
     <Fact>
@@ -99,9 +91,9 @@ Public Class ModuleJobTests
             App.Ui(Sub() f.txtMacId.Text = "ABC")
             App.Click(f.btnSetFactory)
             Assert.True(WaitFor(Function() App.Ui(Function() f.lblMacAddress.Text) = "70:B3:D5:0E:FA:BC"), "the MAC label did not change")
-            Assert.Equal("BC", FlashByte(f, "1D000D"))
+            Assert.Equal("BC", RegisterJobTests.FlashByte(f, "1D000D"))
             App.Click(f.btnEraseFactory)
-            Assert.Equal("FF", FlashByte(f, "1D0000"))
+            Assert.Equal("FF", RegisterJobTests.FlashByte(f, "1D0000"))
         Finally
             ' The module's own id 001 (serial number kept in its registers).
             App.Ui(Sub() f.txtMacId.Text = "001")
@@ -109,14 +101,14 @@ Public Class ModuleJobTests
             App.Ui(Sub() f.txtMacId.Text = keep)
         End Try
         Assert.True(WaitFor(Function() App.Ui(Function() f.lblMacAddress.Text) = "70:B3:D5:0E:F0:01"), "the MAC label did not come back")
-        Assert.Equal("46", FlashByte(f, "1D0000"))
+        Assert.Equal("46", RegisterJobTests.FlashByte(f, "1D0000"))
     End Sub
 
     <Fact>
     Public Sub FactoryIdMustBeHexBelow4096()
         Dim f = App.Connected()
         Dim keep = App.Ui(Function() f.txtMacId.Text)
-        Dim mac = GetReg(f, "99")
+        Dim mac = RegisterJobTests.GetFX3(f, "99")
         Try
             App.Ui(Sub() f.txtMacId.Text = "XYZ")
             App.Click(f.btnSetFactory)
@@ -127,7 +119,7 @@ Public Class ModuleJobTests
         Finally
             App.Ui(Sub() f.txtMacId.Text = keep)
         End Try
-        Assert.Equal(mac, GetReg(f, "99"))
+        Assert.Equal(mac, RegisterJobTests.GetFX3(f, "99"))
     End Sub
 
     <Fact>
@@ -136,15 +128,15 @@ Public Class ModuleJobTests
         ' The clock is first stopped at 2099-01-01 00:00:00 by a raw I2C write to the RTC (0xDE).
         App.Ui(Sub() f.txtSendBytes.Text = "01 00 09 DE 00 00 00 00 01 01 01 99")
         App.Click(f.btnSend)
-        Assert.Equal("99", GetReg(f, "8F"))
+        Assert.Equal("99", RegisterJobTests.GetFX3(f, "8F"))
         Dim before = DateTime.Now
         App.Click(f.btnSetTime)
-        Dim shown = String.Join(" ", {"8F", "8E", "8D", "8C", "8B"}.Select(Function(r) GetReg(f, r)))
+        Dim shown = String.Join(" ", {"8F", "8E", "8D", "8C", "8B"}.Select(Function(r) RegisterJobTests.GetFX3(f, r)))
         Dim after = DateTime.Now
         Assert.Contains(shown, {before.ToString("yy MM dd HH mm"), after.ToString("yy MM dd HH mm")})
         ' Bit 7 of the seconds starts the oscillator.
-        Dim second = GetReg(f, "8A")
-        Assert.True(WaitFor(Function() GetReg(f, "8A") <> second), "the clock does not run")
+        Dim second = RegisterJobTests.GetFX3(f, "8A")
+        Assert.True(WaitFor(Function() RegisterJobTests.GetFX3(f, "8A") <> second), "the clock does not run")
     End Sub
 
     <Fact>
@@ -152,11 +144,11 @@ Public Class ModuleJobTests
         Dim f = App.Connected()
         Dim ini = WritePackage("app.ini", "app-edid.bin")
         ' The program sets and clears bit 7 of the status register 4 around the transfer.
-        Dim status = GetReg(f, "04")
+        Dim status = RegisterJobTests.GetFX3(f, "04")
         App.Files.Enqueue(ini)
         App.Click(f.btnProgramApp)
         Assert.Empty(App.Messages)
-        Assert.Equal(status, GetReg(f, "04"))
+        Assert.Equal(status, RegisterJobTests.GetFX3(f, "04"))
         Dim listing = SerialConsole(f, "ls StreamerApp app-edid.bin StreamerApp.sh StreamerApp.conf")
         Assert.DoesNotContain("No such file", listing)
         For Each name In {"StreamerApp", "app-edid.bin", "StreamerApp.sh", "StreamerApp.conf"}
@@ -169,11 +161,11 @@ Public Class ModuleJobTests
         Dim f = App.Connected()
         Dim ini = WritePackage("broken.ini", "missing-edid.bin")
         IO.File.Delete(IO.Path.Combine(IO.Path.GetDirectoryName(ini), "missing-edid.bin"))
-        Dim status = GetReg(f, "04")
+        Dim status = RegisterJobTests.GetFX3(f, "04")
         App.Files.Enqueue(ini)
         App.Click(f.btnProgramApp)
         Assert.Equal({"Selected file does not exist!"}, App.Messages)
-        Assert.Equal(status, GetReg(f, "04"))
+        Assert.Equal(status, RegisterJobTests.GetFX3(f, "04"))
     End Sub
 
     <Fact>
@@ -196,11 +188,11 @@ Public Class ModuleJobTests
         For Each b In {f.btnInput4, f.btnInput3, f.btnInput2, f.btnInput1}
             App.Click(b)
             App.Click(f.btnSaveConfig)
-            saved.Add(FlashByte(f, "1F0017"))
+            saved.Add(RegisterJobTests.FlashByte(f, "1F0017"))
         Next
         App.Click(f.btnEraseConfig)
         Assert.Equal({"03", "02", "01", "00"}, saved)
-        Assert.Equal("FF", FlashByte(f, "1F0000"))
+        Assert.Equal("FF", RegisterJobTests.FlashByte(f, "1F0000"))
 
         App.Click(f.btnTestLan)
         Assert.Equal({"Server pinged successfully."}, App.Messages)
@@ -212,7 +204,7 @@ Public Class ModuleJobTests
         Assert.False(App.Ui(Function() f.btnCvrtHD.Enabled Or f.btnCvrt4k.Enabled))
         Try
             ' A 4K2USB3 first (device id 2 saved and reset), which may be converted.
-            SetReg(f, "65", "02")
+            RegisterJobTests.SetFX3(f, "65", "02")
             App.Click(f.btnSaveConfig)
             App.Click(f.btnResetFX3)
             Assert.Equal("2997-04 GALVIRIX 4K2USB3", App.Ui(Function() f.lblVendorPRoductID.Text))
@@ -229,37 +221,15 @@ Public Class ModuleJobTests
         Finally
             If App.Ui(Function() f.cbxAutoProgHD.Checked) Then App.Click(f.cbxAutoProgHD)
             ' Back to SHARE2: no device id, no saved configuration.
-            SetReg(f, "65", "00")
+            RegisterJobTests.SetFX3(f, "65", "00")
             App.Click(f.btnEraseConfig)
             App.Click(f.btnResetFX3)
         End Try
         App.Connected()
     End Sub
 
-    Private Shared Function GetReg(f As USB3Debugger.FrmMain, register As String) As String
-        App.Ui(Sub() f.txtFX3Register.Text = register)
-        App.Click(f.btnGetFX3Register)
-        Return App.Ui(Function() f.txtFX3RegisterValue.Text)
-    End Function
-
-    Private Shared Sub SetReg(f As USB3Debugger.FrmMain, register As String, value As String)
-        App.Ui(Sub()
-                   f.txtFX3Register.Text = register
-                   f.txtFX3RegisterValue.Text = value
-               End Sub)
-        App.Click(f.btnSetFX3Register)
-    End Sub
-
     Private Shared Function ReadFlash(f As USB3Debugger.FrmMain, address As Integer, count As Integer) As Byte()
-        Return Enumerable.Range(address, count).Select(Function(a) Convert.ToByte(FlashByte(f, a.ToString("X")), 16)).ToArray()
-    End Function
-
-    Private Shared Function FlashByte(f As USB3Debugger.FrmMain, address As String) As String
-        App.Ui(Sub() f.txtFlashAddress.Text = address)
-        App.Click(f.btnGetFlashValue)
-        ' Program entire flash reads this box as a decimal number.
-        App.Ui(Sub() f.txtFlashAddress.Text = "0")
-        Return App.Ui(Function() f.txtFlashValue.Text)
+        Return Enumerable.Range(address, count).Select(Function(a) Convert.ToByte(RegisterJobTests.FlashByte(f, a.ToString("X")), 16)).ToArray()
     End Function
 
     ''' <summary>Types a line into the serial console and returns the board's answer as the log shows it.</summary>
