@@ -56,7 +56,7 @@ Public Class BootJobTests
     ''' The bootloader is in the tree as soon as it attaches; then the user waits until the form's timer shows the
     ''' module gone (Connect disabled), which lists the tree anew.
     ''' </summary>
-    Private Shared Sub InBootloader()
+    Friend Shared Sub InBootloader()
         Assert.Equal({"Cypress FX3 USB BootLoader Device"}, Tree())
         Dim until = DateTime.Now.AddSeconds(10)
         While App.Ui(Function() App.Form.btnConnect.Enabled) AndAlso DateTime.Now < until

@@ -44,7 +44,9 @@ Public Class ModuleJobTests
 
         App.Click(f.btnPutInBootloader)
         Assert.Equal("Not connected!", App.Ui(Function() f.lblVendorPRoductID.Text), ignoreCase:=True)
-        ' The user brings the boot tab forward and selects the bootloader in the device tree.
+        ' The user waits until the form's timer has listed the device tree anew, brings the boot tab forward and selects
+        ' the bootloader in the tree (a selection made before that listing is cleared by it).
+        BootJobTests.InBootloader()
         BootJobTests.SelectDevice()
         Assert.Contains("ProductID=""00F3""", App.Ui(Function() f.DescText.Text))
 
