@@ -465,7 +465,7 @@ Partial Friend Class FrmMain
                     If MyHid.DeviceAttributes.ProductID = 9 _
                         Or MyHid.DeviceAttributes.ProductID = 10 Then
 
-                        AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate / 100):0.00}"
+                        AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate):0.00}"
 
                     ElseIf GetLineRate(LineRate) Then
 

@@ -425,9 +425,8 @@ Partial Friend Class FrmMain
 
         EnableLog = False
         Dim tmpEnableDebugConsoleWrite As Boolean = EnableDebugConsoleWrite
-        ' This stays False unless captured below. The Finally writes it back to MyHid.EnableLog on
-        ' every exit, so leaving before the capture turns HID logging off.
-        Dim tmpHIDEnableLog As Boolean = False
+        ' Captured again below. The Finally writes it back to MyHid.EnableLog on every exit.
+        Dim tmpHIDEnableLog As Boolean = MyHid IsNot Nothing AndAlso MyHid.EnableLog
         ' Every Exit Sub below still runs the Finally, which restores labels, logging flags,
         ' progress bars and controls.
         Try
@@ -778,10 +777,10 @@ Partial Friend Class FrmMain
                 graph1.BreakTheGraph()
             End If
 
-            ' This is true whenever graph1 is Nothing or its OutputType is PictureBox, whichever
-            ' way the checkbox is set, and then a new DSVideoGraph replaces the old one. An
-            ' existing graph with any other OutputType is reused.
-            If (graph1 Is Nothing) OrElse (graph1.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso Not cbxExternalWindow.Checked) OrElse (graph1.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow.Checked) Then
+            ' This is true whenever graph1 is Nothing, the checkbox is clear or its OutputType is
+            ' PictureBox, and then a new DSVideoGraph replaces the old one. Only a graph already
+            ' on the external window is reused for the external window.
+            If (graph1 Is Nothing) OrElse (Not cbxExternalWindow.Checked) OrElse (graph1.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow.Checked) Then
                 If (form1 Is Nothing) AndAlso cbxExternalWindow.Checked Then
                     form1 = New frmVideo
                     form1.Text = "Video"
@@ -817,7 +816,7 @@ Partial Friend Class FrmMain
                 graph2.BreakTheGraph()
             End If
 
-            If (graph2 Is Nothing) OrElse (graph2.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso Not cbxExternalWindow2.Checked) OrElse (graph2.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow2.Checked) Then
+            If (graph2 Is Nothing) OrElse (Not cbxExternalWindow2.Checked) OrElse (graph2.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow2.Checked) Then
                 If (form2 Is Nothing) AndAlso cbxExternalWindow2.Checked Then
                     form2 = New frmVideo
                     form2.Text = "Video"

@@ -274,6 +274,8 @@ Partial Friend Class FrmMain
                 datasize = CType(FX3ImageReader.BaseStream.Length, Integer)
                 If datasize > DeviceInfo.Size Then
                     MsgBox("FX3 file too big!")
+                    FX3ImageReader.Close()
+                    spiImageWriter.Close()
                     Exit Sub
                 End If
                 ' The FX3 firmware always goes at image offset 0 and overwrites the fill from the
@@ -291,6 +293,8 @@ Partial Friend Class FrmMain
                 datasize = CType(FPGAImageReader.BaseStream.Length, Integer)
                 If datasize > DeviceInfo.Size Then
                     MsgBox("FPGA file too big!")
+                    FPGAImageReader.Close()
+                    spiImageWriter.Close()
                     Exit Sub
                 End If
                 FPGAStartAddress = DeviceInfo.FirstAddressActive
@@ -337,6 +341,8 @@ Partial Friend Class FrmMain
                 datasize = CType(EDIDImageReader.BaseStream.Length, Integer)
                 If datasize > DeviceInfo.Size Then
                     MsgBox("EDID file too big!")
+                    EDIDImageReader.Close()
+                    spiImageWriter.Close()
                     Exit Sub
                 End If
 
@@ -383,20 +389,32 @@ Partial Friend Class FrmMain
     Private Sub btnGetFlashValue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetFlashValue.Click
         Dim result As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
         ' The address text is always read as hex. Only Data(0) of the two-byte buffer is read and
-        ' shown, and the result code is not checked.
-        Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
-        Dim Data(1) As Byte
-        result = ReadSPIEEPROM(addr, 1, Data)
-        txtFlashValue.Text = String.Format("{0:X2}", Data(0))
+        ' shown.
+        Try
+            Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
+            Dim Data(1) As Byte
+            result = ReadSPIEEPROM(addr, 1, Data)
+            If result = HIDCommand.ErrorCode.HID_ACK Then
+                txtFlashValue.Text = String.Format("{0:X2}", Data(0))
+            Else
+                MessageBoxHIDErrorCode(result, RequestType.Read)
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub btnSetFlashValue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetFlashValue.Click
         Dim result As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
-        Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
-        Dim Data(1) As Byte
-        Dim xaddr As ULong = addr
-        Data(0) = CByte("&H" & txtFlashValue.Text)
-        result = WriteSPIEEPROM(xaddr, Data)
+        Try
+            Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
+            Dim Data(1) As Byte
+            Dim xaddr As ULong = addr
+            Data(0) = CByte("&H" & txtFlashValue.Text)
+            result = WriteSPIEEPROM(xaddr, Data)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
     End Sub
 

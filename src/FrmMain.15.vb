@@ -70,26 +70,34 @@ Partial Class FrmMain
     Private Sub btnGetSdiValue_Click(sender As Object, e As EventArgs) Handles btnGetSdiValue.Click
         Dim Error_Code As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
         ' Prefixing "&H" makes the implicit conversion read the text box as hexadecimal. Text that
-        ' is not valid hex throws here, and nothing catches it.
-        Dim sdiAddress As UInt64 = "&H" + txtSdiAddress.Text
-        Dim data(2) As Byte
-        Error_Code = ReadSDI(sdiAddress, 2, data)
-        ' data(1) is shown as the high byte. With data(0) = &H34 and data(1) = &H12 the box shows
-        ' "1234".
-        txtSdiValue.Text = String.Format("{0:X2}{1:X2}", data(1), data(0))
+        ' is not valid hex throws here, and its message is shown.
+        Try
+            Dim sdiAddress As UInt64 = "&H" + txtSdiAddress.Text
+            Dim data(2) As Byte
+            Error_Code = ReadSDI(sdiAddress, 2, data)
+            ' data(1) is shown as the high byte. With data(0) = &H34 and data(1) = &H12 the box shows
+            ' "1234".
+            txtSdiValue.Text = String.Format("{0:X2}{1:X2}", data(1), data(0))
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
     Private Sub btnSetSdiValue_Click(sender As Object, e As EventArgs) Handles btnSetSdiValue.Click
         Dim Error_Code As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
         Dim sdiAddress As String = txtSdiAddress.Text
         Dim data(2) As Byte
-        Dim SdiAddressHex As UInt64 = "&H" + sdiAddress
-        Dim sdiData As UInt16 = CShort("&H" + txtSdiValue.Text)
+        Try
+            Dim SdiAddressHex As UInt64 = "&H" + sdiAddress
+            Dim sdiData As UInt16 = CUShort("&H" + txtSdiValue.Text)
 
-        ' The high byte goes first. Entering "1234" gives data(0) = &H12 and data(1) = &H34.
-        data(0) = (sdiData And &HFF00) >> 8
-        data(1) = (sdiData And &HFF) >> 0
-        Error_Code = WriteSDI(SdiAddressHex, data)
+            ' The high byte goes first. Entering "1234" gives data(0) = &H12 and data(1) = &H34.
+            data(0) = (sdiData And &HFF00) >> 8
+            data(1) = (sdiData And &HFF) >> 0
+            Error_Code = WriteSDI(SdiAddressHex, data)
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
     End Sub
 
 #End Region
@@ -148,7 +156,7 @@ Partial Class FrmMain
             End While
             ' The UI is changed only after the shell has answered. An early exit above leaves
             ' Timer4 and the controls untouched. Timer4 is switched back on at the end of this
-            ' method.
+            ' method, and with the controls when the uname check below gives up.
             Timer4.Enabled = False
             EnableControl(False)
 
@@ -175,6 +183,9 @@ Partial Class FrmMain
                 End If
                 If (count = ((10000 / wait) - 1)) Then
                     MsgBox("Programming issue.")
+                    Me.EnableLog = True
+                    pgsAppUpdate.Visible = False
+                    EnableControl(True)
                     Exit Sub
                 End If
                 count = count + 1
@@ -332,7 +343,7 @@ Partial Class FrmMain
                 If (deviceType.Contains("install_yocto.sh")) Then
                     Exit While
                 End If
-                If (count = 5) Then
+                If (count = 4) Then
                     MsgBox("Problem when flashing module. Make sure the SD card is inserted and the DIP swich 5 is in ON position.")
                     Exit Sub
                 End If
@@ -408,6 +419,11 @@ Partial Class FrmMain
 
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            ' Also after a failure, the controls (and with them Timer2 and Timer4) come back.
+            EnableControl(True)
+            lblFlashUpdate.Text = ""
+            pggFlashUpdate.Visible = False
         End Try
 
     End Sub

@@ -643,7 +643,8 @@ Partial Class FrmMain
                                 ' Only interfaces whose path contains "mi_02" or "mi_04" are
                                 ' accepted. Contains is a case-sensitive ordinal match, so the
                                 ' path must carry the lowercase form. A matching device on any
-                                ' other interface updates the label but does not stop the loop.
+                                ' other interface updates the label and has its handle closed,
+                                ' but does not stop the loop.
                                 If (DevicePathName(MemberIndex).Contains("mi_02") Or DevicePathName(MemberIndex).Contains("mi_04")) Then
 
                                     myDeviceDetected = True
@@ -654,6 +655,8 @@ Partial Class FrmMain
                                     ' it on for the accepted interface.
                                     Timer2.Enabled = True
 
+                                Else
+                                    hidHandle.Close()
                                 End If
                             Else
                                 myDeviceDetected = False

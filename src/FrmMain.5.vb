@@ -389,6 +389,7 @@ Partial Friend Class FrmMain
             EnableControl(False)
 
         Catch ex As Exception
+            DisplayException(Name, ex)
         End Try
     End Sub
 	

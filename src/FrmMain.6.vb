@@ -681,9 +681,9 @@ Partial Friend Class FrmMain
                 Return False
             End If
 
-            If Not (lineRate >= 0) Then
-                ' -1 together with False marks an unusable measurement, while 0 is left when a
-                ' register read fails.
+            If Not (lineRate > 0) Then
+                ' -1 together with False marks an unusable (zero) measurement, while 0 is left
+                ' when a register read fails.
                 frameRate = -1
                 Return False
             End If
@@ -708,8 +708,10 @@ Partial Friend Class FrmMain
             ' Register 9 is the high byte and register 10 the low byte. The value is returned as
             ' read, with no line-rate arithmetic.
             err = GetFX3Register(9, tmp)
+            If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = (CUShort(tmp) << 8)
             err = GetFX3Register(10, tmp)
+            If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = frameRate + tmp
             Return True
         Catch ex As Exception

@@ -61,7 +61,8 @@ Partial Class FrmMain
                         Me.rtbTerminal.Clear()
                         AddStringToLogProg("New device detected.", Color.Black)
                         ' Timer1 is stopped so no further tick starts while this sequence and its
-                        ' waits run. It is turned back on at the end of the sequence.
+                        ' waits run. It is turned back on at the end of the sequence, or in the
+                        ' Catch below when a call in it throws.
                         Timer1.Enabled = False
                         Connect()
                         AddStringToLogProg("Programming device into HD2USB3.", Color.Black)
@@ -141,6 +142,7 @@ Partial Class FrmMain
 
 
         Catch ex As Exception
+            Timer1.Enabled = True
         Finally
             EnableDebugConsoleWrite = OldEnableDebugConsoleWrite
             If Not MyHid Is Nothing Then

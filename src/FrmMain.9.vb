@@ -66,6 +66,7 @@ Partial Friend Class FrmMain
             If FileLength > SPILocation.Size Then
 
                 MsgBox("The image file is too big to fit in SPI EEPROM!")
+                Reader.Close()
                 Return 0
 
             End If
@@ -266,6 +267,10 @@ Partial Friend Class FrmMain
                 Cmd = System.Text.Encoding.UTF8.GetBytes(Cmdstr)
 
                 ErrCode = WriteUart(0, Cmd)
+                If ErrCode <> 0 Then
+                    MessageBoxHIDErrorCode(ErrCode, FrmMain.RequestType.Unspecified)
+                    Return 0
+                End If
 
 
                 Do
@@ -509,7 +514,7 @@ Partial Friend Class FrmMain
     'Erases all SPI except EDID
     Public Function EraseSPIErase(ByVal SPIBase As Byte, ByVal NumberOfSectors As UInt32) As Boolean
 
-        ' Sends NumberOfSectors erase commands for Sector, which is set from SPIBase. It retries
+        ' Sends one erase command for each of NumberOfSectors sectors from SPIBase on. It retries
         ' while the device is busy and waits 3 seconds after each command. There is no progress
         ' bar.
         Try
@@ -535,6 +540,7 @@ Partial Friend Class FrmMain
                 End While
 
                 Utils.BaseUtility.Time.Wait(3000)
+                Sector += 1
 
             Next SectorCount
             Return 1

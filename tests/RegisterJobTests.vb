@@ -186,6 +186,11 @@ Public Class RegisterJobTests
         Assert.Equal("C3", FlashByte(f, "30010"))
         SetFlashByte(f, "30010", before)
         Assert.Equal(before, FlashByte(f, "30010"))
+        ' A read past the end of the 2 MiB flash, and an empty address, are reported; the box keeps its value.
+        Assert.Equal(before, FlashByte(f, "200000"))
+        Assert.Contains("Bad Address", Assert.Single(App.Messages))
+        Assert.Equal(before, FlashByte(f, ""))
+        Assert.Single(App.Messages)
         Type(f, f.txtFlashAddress, "0")
     End Sub
 
@@ -198,6 +203,11 @@ Public Class RegisterJobTests
         Type(f, f.txtSdiValue, "")
         App.Click(f.btnGetSdiValue)
         Assert.Equal("1234", App.Ui(Function() f.txtSdiValue.Text))
+        ' A value above 7FFF.
+        Type(f, f.txtSdiValue, "ABCD")
+        App.Click(f.btnSetSdiValue)
+        App.Click(f.btnGetSdiValue)
+        Assert.Equal("ABCD", App.Ui(Function() f.txtSdiValue.Text))
         Type(f, f.txtSdiAddress, "124")
         App.Click(f.btnGetSdiValue)
         Assert.Equal("0000", App.Ui(Function() f.txtSdiValue.Text))
