@@ -57,6 +57,9 @@ Public Class DSAudioGraph
     Protected _AudioInputCLSID As Guid
     Protected _AudioInputName As String
 
+    Protected _AudioRendererCLSID As Guid
+    Protected _AudioRendererName As String
+
     ' our running object table base
     Private rot As DsROTEntry = Nothing
 
@@ -127,8 +130,8 @@ Public Class DSAudioGraph
     End Property
     Public ReadOnly Property isGraphBuilded() As Boolean
         Get
-            ' This returns False whenever VideoSourceFilterName is empty; closeinterfaces and
-            ' DisconnectTheGraph both set that name to "".
+            ' A successful build sets VideoSourceFilterName to the device name; closeinterfaces and
+            ' DisconnectTheGraph both set it to "", and then this returns False.
             If GraphBuilder Is Nothing OrElse CaptureGraphBuilder Is Nothing OrElse VideoWindow Is Nothing OrElse MediaControl Is Nothing OrElse MediaEventEx Is Nothing OrElse VideoSourceFilterName = "" Then
                 Return False
             Else
@@ -260,6 +263,7 @@ Public Class DSAudioGraph
                     hr = CaptureGraphBuilder.RenderStream(PinCategory.Capture, MediaType.Audio, AudioSourceFilter, Nothing, AudioRendererFilter)
                     Debug.WriteLine("Render the preview pin on the video capture filter : " & DsError.GetErrorText(hr))
                     DsError.ThrowExceptionForHR(hr)
+                    _VideoSourceFilterName = FilterName
 
                     RaiseEvent OnGraphBuilded(Me, True)
                     Return True
@@ -321,6 +325,7 @@ Public Class DSAudioGraph
                     hr = CaptureGraphBuilder.RenderStream(PinCategory.Capture, MediaType.Audio, AudioSourceFilter, Nothing, AudioRendererFilter)
                     Debug.WriteLine("Render the preview pin on the video capture filter : " & DsError.GetErrorText(hr))
                     DsError.ThrowExceptionForHR(hr)
+                    _VideoSourceFilterName = FilterName
 
                     RaiseEvent OnGraphBuilded(Me, True)
                     Return True
@@ -351,7 +356,8 @@ Public Class DSAudioGraph
                     Me.rot = New DsROTEntry(Me.GraphBuilder)
 
                     ' Run is tried up to 10 times with no delay between tries, stopping at the
-                    ' first call that does not throw.
+                    ' first call that does not throw. The last failure is shown by the catch below
+                    ' and CurrentState stays unchanged.
                     Dim STOP_TRIES As Integer = 10
                     Dim SuccessedSTOP As Boolean = False
 
@@ -363,6 +369,7 @@ Public Class DSAudioGraph
                             SuccessedSTOP = True
                         Catch ex As Exception
                             Debug.WriteLine("Start capturing video data exception: " + ex.Message)
+                            If STOP_TRIES = 1 Then Throw
                             SuccessedSTOP = False
                         End Try
                         STOP_TRIES -= 1
@@ -500,6 +507,7 @@ Public Class DSAudioGraph
 
         ' Get the media control interface
         Me.MediaControl = DirectCast(GraphBuilder, IMediaControl)
+        Me.MediaControlRecorder = DirectCast(GraphBuilder, IMediaControl)
 
         ' Get the video windowless window
         Me.VideoWindow = DirectCast(GraphBuilder, IVideoWindow)
@@ -507,9 +515,8 @@ Public Class DSAudioGraph
         ' Get the event control interface
         Me.MediaEventEx = DirectCast(GraphBuilder, IMediaEventEx)
 
-        ' This is a separate graph instance from GraphBuilder; the build methods add filters only
-        ' to GraphBuilder.
-        Me.FilterGraph = New DirectShowLib.FilterGraph
+        ' The same graph as GraphBuilder, so DisconnectTheGraph reaches the pins the build connected.
+        Me.FilterGraph = DirectCast(GraphBuilder, IFilterGraph2)
 
         If _OutputType = WindowType.PictureBox Then
             Dim capFilter As Type = Type.GetTypeFromCLSID(DShowNET.Clsid.SampleGrabber)
@@ -555,7 +562,7 @@ Public Class DSAudioGraph
             Dim bfound As Boolean = False
 
             ' Loop through each audio device moniker
-            While (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0) And (bfound = False)
+            While (bfound = False) AndAlso (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0)
                 ' Get the property bag interface from the moniker.
 
                 Dim iid As Guid = GetType(IBaseFilter).GUID
@@ -609,8 +616,13 @@ Public Class DSAudioGraph
                     End If
                 End If
                 propBag = Nothing
-                ' The property bag is released on every pass, whether or not the name matched.
+                ' The property bag is released on every pass, whether or not the name matched; the
+                ' moniker too, unless it matched (it is released below).
                 Marshal.ReleaseComObject(propBagObj)
+                If Not bfound Then
+                    Marshal.ReleaseComObject(moniker(0))
+                    moniker(0) = Nothing
+                End If
             End While
 
             If moniker(0) IsNot Nothing Then
@@ -653,7 +665,7 @@ Public Class DSAudioGraph
             Dim bfound As Boolean = False
 
             ' Loop through each audio device moniker
-            While (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0) And (bfound = False)
+            While (bfound = False) AndAlso (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0)
                 ' Get the property bag interface from the moniker.
 
                 Dim iid As Guid = GetType(IBaseFilter).GUID
@@ -673,17 +685,15 @@ Public Class DSAudioGraph
                         Debug.WriteLine("Error in getting filter name : " & DsError.GetErrorText(hr))
                     End If
                     If CType(Value, String) = RendererName Then
-                        ' This writes the same fields as FindAudioInput, so once a renderer is
-                        ' found, AudioInputName and AudioInputCLSID return the renderer's name and
-                        ' CLSID, not the capture device's.
-                        _AudioInputName = RendererName
+                        ' The renderer's name and CLSID are kept apart from the capture device's.
+                        _AudioRendererName = RendererName
                         'get the clsid of filter
                         Value = ""
                         hr = propBag.Read("CLSID", Value, Nothing)
                         If hr <> 0 Then
                             Debug.WriteLine("Error in getting filter CLSID : " & DsError.GetErrorText(hr))
                         End If
-                        _AudioInputCLSID = New Guid(CType(Value, String))
+                        _AudioRendererCLSID = New Guid(CType(Value, String))
 
                         ' Bind Moniker to a filter object
                         Try
@@ -704,6 +714,10 @@ Public Class DSAudioGraph
                 End If
                 propBag = Nothing
                 Marshal.ReleaseComObject(propBagObj)
+                If Not bfound Then
+                    Marshal.ReleaseComObject(moniker(0))
+                    moniker(0) = Nothing
+                End If
             End While
 
             If moniker(0) IsNot Nothing Then
@@ -752,7 +766,7 @@ Public Class DSAudioGraph
 
             ' Loop through each moniker
 
-            While (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0) And (bfound = False)
+            While (bfound = False) AndAlso (devices.Next(moniker.Length, moniker, IntPtr.Zero) = 0)
                 ' Get the property bag interface from the moniker.
 
                 Dim iid As Guid = GetType(IBaseFilter).GUID
@@ -787,6 +801,10 @@ Public Class DSAudioGraph
                 End If
                 propBag = Nothing
                 Marshal.ReleaseComObject(propBagObj)
+                If Not bfound Then
+                    Marshal.ReleaseComObject(moniker(0))
+                    moniker(0) = Nothing
+                End If
             End While
 
             If moniker(0) IsNot Nothing Then
@@ -838,9 +856,10 @@ Public Class DSAudioGraph
             hr = CaptureGraphBuilder.FindPin(AudioSourceFilter, PinDirection.Output, Nothing, Nothing, False, 0, AudioPin)
             Debug.WriteLine("FindPin of Syrilia audio to our graph : " & DsError.GetErrorText(hr))
             ' This throw is not caught inside this method, so a failed FindPin reaches the caller
-            ' of DisconnectTheGraph. Unlike closeinterfaces, nothing is released here.
+            ' of DisconnectTheGraph. Only the pin is released here; closeinterfaces releases the rest.
             DsError.ThrowExceptionForHR(hr)
             Me.FilterGraph.Disconnect(AudioPin)
+            Marshal.ReleaseComObject(AudioPin)
         Else
             Dim success As Boolean = True
         End If
@@ -949,8 +968,8 @@ Public Class DSAudioGraph
     Private Sub HandleGraphEvent()
         Dim hr As Integer = 0
         Dim evCode As EventCode
-        Dim evParam1 As Integer
-        Dim evParam2 As Integer
+        Dim evParam1 As IntPtr
+        Dim evParam2 As IntPtr
 
         If Me.MediaEventEx Is Nothing Then
             Return
@@ -982,7 +1001,7 @@ Public Class DSAudioGraph
         If Not Me.VideoWindow Is Nothing Then
             ' Forwarded only while a video window interface exists; after closeinterfaces it is
             ' Nothing and nothing is passed on.
-            Me.VideoWindow.NotifyOwnerMessage(m.HWnd, m.Msg, m.WParam.ToInt32, m.LParam.ToInt32)
+            Me.VideoWindow.NotifyOwnerMessage(m.HWnd, m.Msg, m.WParam, m.LParam)
 
         End If
 

@@ -28,11 +28,14 @@ Public Class frmVideo
 
 
     ''' <summary>
-    ''' Every close request is cancelled, whatever its reason, so this form stays open and must be
-    ''' hidden rather than closed.
+    ''' A close request is cancelled and the form hidden, so it can be shown again; only the
+    ''' application's exit and Windows shutdown close it.
     ''' </summary>
     Private Sub frmVideo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        e.Cancel = True
+        If e.CloseReason <> CloseReason.ApplicationExitCall AndAlso e.CloseReason <> CloseReason.WindowsShutDown Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub frmVideo_Resize(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Resize
@@ -41,7 +44,7 @@ Public Class frmVideo
         End If
     End Sub
 
-    Protected Sub WndProc(ByRef m As Message)
+    Protected Overrides Sub WndProc(ByRef m As Message)
         If Not graph Is Nothing Then
             graph.Notify(m)
         End If

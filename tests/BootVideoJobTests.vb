@@ -194,7 +194,7 @@ Public Class BootJobTests
 End Class
 
 ' Jobs 35-36: the video and audio device lists, the capabilities of the chosen device and the frame rates of the
-' chosen capability (UpdateFrameRateSelection), for both inputs.
+' chosen capability (UpdateFrameRateSelection), for both inputs; the audio graph and the separate video window.
 Public Class VideoJobTests
 
     Private Shared Function Items(box As ComboBox) As List(Of String)
@@ -239,5 +239,101 @@ Public Class VideoJobTests
             Assert.Equal("60", App.Ui(Function() box.Rates.Text))
             App.Ui(Sub() box.Caps.SelectedIndex = 0)
         Next
+    End Sub
+
+    ''' <summary>The audio graph on the stand-in's audio input, bound here: Mono refuses FindAudioInput's COM releases.</summary>
+    Private Class AudioGraph
+        Inherits USB3Debugger.DSAudioGraph
+        Public Source As DirectShowLib.IBaseFilter
+
+        Public Sub New()
+            MyBase.New("SYRILIA Audio", IntPtr.Zero)
+        End Sub
+
+        Public Overrides Function FindAudioInput(FilterName As String) As DirectShowLib.IBaseFilter
+            Dim o As Object = Nothing
+            DirectShowLib.DsDevice.GetDevicesOfCat(DirectShowLib.FilterCategory.AudioInputDevice)(0).Mon.BindToObject(Nothing, Nothing, GetType(DirectShowLib.IBaseFilter).GUID, o)
+            Source = CType(o, DirectShowLib.IBaseFilter)
+            Return Source
+        End Function
+    End Class
+
+    ''' <summary>A video window that counts the messages passed on to it, and a media control whose Run fails.</summary>
+    Private Class Fake
+        Implements DirectShowLib.IVideoWindow, DirectShowLib.IMediaControl
+        Public Messages As Integer
+
+        Public Function NotifyOwnerMessage(hwnd As IntPtr, msg As Integer, wParam As IntPtr, lParam As IntPtr) As Integer Implements DirectShowLib.IVideoWindow.NotifyOwnerMessage
+            Messages += 1
+            Return 0
+        End Function
+        Public Function Run() As Integer Implements DirectShowLib.IMediaControl.Run
+            Return &H80004005
+        End Function
+        Public Function Done() As Integer Implements DirectShowLib.IMediaControl.Stop, DirectShowLib.IMediaControl.StopWhenReady
+            Return 0
+        End Function
+        Public Function Style(s As DirectShowLib.WindowStyle) As Integer Implements DirectShowLib.IVideoWindow.put_WindowStyle
+            Return 0
+        End Function
+        Public Function Visible(v As DirectShowLib.OABool) As Integer Implements DirectShowLib.IVideoWindow.put_Visible
+            Return 0
+        End Function
+        Public Function Owner(o As IntPtr) As Integer Implements DirectShowLib.IVideoWindow.put_Owner
+            Return 0
+        End Function
+        Public Function Position(x As Integer, y As Integer, w As Integer, h As Integer) As Integer Implements DirectShowLib.IVideoWindow.SetWindowPosition
+            Return 0
+        End Function
+    End Class
+
+    Private Shared Sub SetField(Of T)(o As T, name As String, value As Object)
+        GetType(T).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(o, value)
+    End Sub
+
+    <Fact>
+    Public Sub AudioGraphBuildsRecordsDisconnectsAndShowsAFailedRun()
+        App.Start()
+        Dim g As New AudioGraph With {.SelectedAudioDev = "SYRILIA SHARE2 Audio"}
+        App.Ui(Sub() App.Messages.Clear())
+        Assert.True(App.Ui(Function() g.BuildTheGraph()))
+        Assert.True(g.isGraphBuilded)
+        App.Ui(Sub() g.Record(True))
+        Assert.Empty(App.Messages)
+        Assert.True(g.isGraphRunning)
+        App.Ui(Sub() g.Record(False))
+        ' The capture pin is free again (Mono then refuses the release of the stand-in's managed pin).
+        App.Ui(Sub()
+                   Try
+                       g.DisconnectTheGraph()
+                   Catch ex As ArgumentException
+                   End Try
+               End Sub)
+        Dim pin As DirectShowLib.IPin = Nothing
+        Assert.Equal(0, New DirectShowLib.CaptureGraphBuilder2().FindPin(g.Source, DirectShowLib.PinDirection.Output, Nothing, Nothing, True, 0, pin))
+        ' Run failing on every try is shown and the graph is not taken as running.
+        SetField(Of USB3Debugger.DSAudioGraph)(g, "MediaControl", New Fake)
+        App.Ui(Sub() g.Play(True))
+        Assert.Contains("Unspecified error", Assert.Single(App.Messages))
+        Assert.False(g.isGraphRunning)
+    End Sub
+
+    <Fact>
+    Public Sub VideoWindowPassesMessagesToItsGraphAndHidesOnClose()
+        App.Start()
+        Dim window As New Fake
+        Dim g As New USB3Debugger.GENIE1080P.DSVideoGraph("SYRILIA", IntPtr.Zero)
+        SetField(g, "VideoWindow", window)
+        Dim form = App.Ui(Function() New USB3Debugger.frmVideo With {.DSGraph = g})
+        App.Ui(Sub() form.Show())
+        Assert.True(App.Ui(Function() window.Messages) > 0)
+        ' The user's close hides the window, kept for the next video; Windows shutdown closes it.
+        App.Ui(Sub() form.Close())
+        Assert.False(App.Ui(Function() form.Visible))
+        Assert.False(App.Ui(Function() form.IsDisposed))
+        Dim shutdown As New FormClosingEventArgs(CloseReason.WindowsShutDown, False)
+        App.Ui(Sub() GetType(Form).GetMethod("OnFormClosing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(form, {shutdown}))
+        Assert.False(shutdown.Cancel)
+        App.Ui(Sub() form.Dispose())
     End Sub
 End Class
