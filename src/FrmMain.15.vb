@@ -240,6 +240,7 @@ Partial Class FrmMain
 
                 'chmod
                 data = Encoding.UTF8.GetBytes("cd /home/root" + vbCr)
+                Error_Code = WriteUart(0, data)
                 data = Encoding.UTF8.GetBytes(String.Format("/bin/chmod +x {0}", "/etc/init.d/StreamerApp.sh") + vbCr)
                 Error_Code = WriteUart(0, data)
 
