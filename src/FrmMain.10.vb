@@ -45,8 +45,8 @@ Partial Friend Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' This overload takes the first device with ProductID &amp;H4720. If none matches, myDevice is
-    ''' left at the last enumerated device.
+    ''' This overload takes the first device with ProductID &amp;H4720. If none matches, nothing is
+    ''' downloaded.
     ''' </summary>
     Private Sub DowloadFx3FirmwareToRAM(ByVal Firmware As String)
         ' Set the CypressUsb3SuiteDevice object for this USB device.
@@ -55,7 +55,7 @@ Partial Friend Class FrmMain
             If (myDevice IsNot Nothing) AndAlso myDevice.ProductID = &H4720 Then Exit For
         Next
 
-        If myDevice Is Nothing Then Exit Sub
+        If myDevice Is Nothing OrElse myDevice.ProductID <> &H4720 Then Exit Sub
         Dim Fx3 As CyFX3Device = TryCast(myDevice, CyFX3Device)
 
         If Fx3 Is Nothing Then Exit Sub
@@ -304,10 +304,10 @@ Partial Friend Class FrmMain
                 End If
 
                 If MyHid.DeviceAttributes.ProductID = 16 Or MyHid.DeviceAttributes.ProductID = 4 Then
-                    ' Both parts must hold to disable the convert buttons, so 6.13 disables while
-                    ' 6.14 and 7.0 enable. If the FX3 version read failed, both parts stay 0 and
-                    ' the buttons are disabled.
-                    If AVersW <= 6 And AVersX < 14 Then
+                    ' Versions below 6.14 disable the convert buttons, so 5.20 and 6.13 disable
+                    ' while 6.14 and 7.0 enable. If the FX3 version read failed, both parts stay 0
+                    ' and the buttons are disabled.
+                    If AVersW < 6 Or (AVersW = 6 And AVersX < 14) Then
                         btnCvrt4k.Enabled = False
                         btnCvrtHD.Enabled = False
                     Else

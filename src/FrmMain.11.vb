@@ -166,6 +166,7 @@ Partial Friend Class FrmMain
             End If
 
         Catch ex As Exception
+            MsgBox(ex.ToString())
         Finally
             EnableLog = True
             EnableControl(True)

@@ -116,7 +116,7 @@ Partial Friend Class FrmMain
                 ' gives milliseconds. Example: 1234560000 is shown as 123456ms.
                 If l_pts1 >= 0 AndAlso Not l_pts2 < 0 Then
                     Label25.Text = String.Format("{0}ms --> {1}ms", Int(l_pts1 / 10000.0), Int(l_pts2 / 10000.0))
-                    Label27.Text = String.Format("{0}.{1}ms", Int((l_pts2 - l_pts1) / 10000.0), Int((l_pts2 - l_pts1) Mod 10000))
+                    Label27.Text = String.Format("{0}.{1:0000}ms", Int((l_pts2 - l_pts1) / 10000.0), Int((l_pts2 - l_pts1) Mod 10000))
                 Else
                     Label25.Text = "No PTS Detected!"
                     Label27.Text = "No PTS Detected!"
@@ -437,7 +437,7 @@ Partial Friend Class FrmMain
             Dim productid As Integer = MyHid.DeviceAttributes.ProductID
             ' Only devices with a product ID below 200 get two zero bytes written at EEPROM
             ' address 0 and then FX3 register 255 set to 1, followed by a pause. Non-numeric text
-            ' in txtFlashAddress throws here, and the Catch just restores the UI.
+            ' in txtFlashAddress throws here, and the Catch shows it and restores the UI.
             If productid < 200 Then
                 Dim errr As HIDCommand.ErrorCode
                 errr = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
@@ -496,6 +496,7 @@ Partial Friend Class FrmMain
             txtProgramming.Visible = False
             Me.Enabled = True
         Catch Exp As Exception
+            MsgBox(Exp.ToString)
             txtProgramming.Visible = False
             Me.Enabled = True
         End Try

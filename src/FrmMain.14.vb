@@ -289,7 +289,7 @@ Partial Friend Class FrmMain
                 FPGAImageReader = New BinaryReader(File.Open(txtFPGABitstream.Text, FileMode.Open))
                 DeviceInfo = GetDeviceSPILocation(HIDCommand.SPILocationDesc.FPGA)
                 datasize = CType(FPGAImageReader.BaseStream.Length, Integer)
-                If datasize > DeviceInfo.Size Then
+                If datasize + 256 > DeviceInfo.Size Then
                     MsgBox("FPGA file too big!")
                     Exit Sub
                 End If
@@ -370,13 +370,15 @@ Partial Friend Class FrmMain
 
             Dim result As HIDCommand.ErrorCode
             ' Register 240 is written with 1 here and with 0 by btnEraseConfig. A non-ACK result
-            ' and any exception are both silent.
+            ' and any exception are reported.
             result = SetFX3Register(240, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -406,6 +408,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(240, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -418,10 +421,11 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            ' All layout buttons write register 239; each writes its own value from 0 to 8. Errors
-            ' and exceptions give no feedback.
+            ' All layout buttons write register 239; each writes its own value from 0 to 8. A
+            ' write that is not acknowledged is reported.
             result = SetFX3Register(239, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -435,6 +439,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -448,6 +453,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -461,6 +467,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 3)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -474,6 +481,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 4)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -487,6 +495,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 5)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -500,6 +509,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 6)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -513,6 +523,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 7)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -526,6 +537,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             result = SetFX3Register(239, 8)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -537,10 +549,11 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            ' The swap button writes register 238 and, like the layout buttons, gives no feedback
-            ' on failure.
+            ' The swap button writes register 238 and, like the layout buttons, reports a write
+            ' that is not acknowledged.
             result = SetFX3Register(238, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
 
@@ -642,14 +655,19 @@ Partial Friend Class FrmMain
 
             result = SetFX3Register(101, 1)
             ' This is the same write btnSaveConfig makes, sent after the register 101 value.
-            ' Neither result is checked before the 3000 ms wait and ResetFX3.
-            result = SetFX3Register(240, 1)
+            ' A write that is not acknowledged is reported, and the device is then not reset.
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
+                Exit Sub
+            End If
             Dim MS = 3000
             BaseUtility.Time.Wait(MS)
             ResetFX3()
 
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -660,18 +678,23 @@ Partial Friend Class FrmMain
 
             ' This matches btnCvrtHD except for the register 101 value, 2 here instead of 1.
             result = SetFX3Register(101, 2)
-            result = SetFX3Register(240, 1)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
+                Exit Sub
+            End If
             Dim MS = 3000
             BaseUtility.Time.Wait(MS)
             ResetFX3()
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
     Private Sub btnSetTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSetTime.Click
         Try
-            Dim result As HIDCommand.ErrorCode
+            Dim result As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_ACK
             Dim value As Byte = 0
             Dim Current_Time As Date
             Current_Time = System.DateTime.Now
@@ -685,40 +708,44 @@ Partial Friend Class FrmMain
             ' Subtracting the truncated tens times 10 leaves the units digit, i.e. x Mod 10.
             ' Math.Round only turns the Double back into a whole number.
             value = value Or Math.Round(Current_Time.Second - Math.Truncate(Current_Time.Second / 10) * 10)
-            result = SetFX3I2CRegister(222, 0, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 0, value)
             'minutes
             value = 0
             value = value Or CLng(Fix(Current_Time.Minute / 10)) << 4
             value = value Or Math.Round(Current_Time.Minute - Math.Truncate(Current_Time.Minute / 10) * 10)
-            result = SetFX3I2CRegister(222, 1, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 1, value)
             'hours
             value = 0
             ' DateTime.Hour is 0–23, so the hours register gets 24-hour BCD. For example, 18 gives
             ' 0x18.
             value = value Or CLng(Fix(Current_Time.Hour / 10)) << 4
             value = value Or Math.Round(Current_Time.Hour - Math.Truncate(Current_Time.Hour / 10) * 10)
-            result = SetFX3I2CRegister(222, 2, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 2, value)
             'day 
             value = 0
             value = value Or CLng(Fix(Current_Time.Day / 10)) << 4
             value = value Or Math.Round(Current_Time.Day - Math.Truncate(Current_Time.Day / 10) * 10)
             ' Register index 3 is skipped. Day, month and year go to indexes 4, 5 and 6 of I2C
             ' address 222.
-            result = SetFX3I2CRegister(222, 4, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 4, value)
             'Months
             value = 0
             value = value Or CLng(Fix(Current_Time.Month / 10)) << 4
             value = value Or Math.Round(Current_Time.Month - Math.Truncate(Current_Time.Month / 10) * 10)
-            result = SetFX3I2CRegister(222, 5, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 5, value)
             'Year
             value = 0
             ' The year is stored as the offset from 2000. It only stays two BCD digits while that
             ' offset is 0–99.
             value = value Or CLng(Fix((Current_Time.Year - 2000) / 10)) << 4
             value = value Or Math.Round(Current_Time.Year - 2000 - Math.Truncate((Current_Time.Year - 2000) / 10) * 10)
-            result = SetFX3I2CRegister(222, 6, value)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3I2CRegister(222, 6, value)
+            If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
+            End If
 
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -730,6 +757,7 @@ Partial Friend Class FrmMain
             Dim datacheck(6) As Byte
             Dim hexChecked As String
             Dim val_MacReg As UInt16
+            Dim result As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_ACK
             hexChecked = ""
             If Not ValidateHexStringisShort(Mac_ID, hexChecked) Then
                 MsgBox("Error The register must be a valid hexadecimal string from 0x000 to 0xFFF")
@@ -741,10 +769,10 @@ Partial Friend Class FrmMain
             If mac_id_legth >= 0 And mac_id_legth <= 4095 Then
                 ' Registers 148–151 always get these fixed bytes; only 152 and 153 depend on the
                 ' entered ID.
-                SetFX3Register(148, &H70)
-                SetFX3Register(149, &HB3)
-                SetFX3Register(150, &HD5)
-                SetFX3Register(151, &HE)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(148, &H70)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(149, &HB3)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(150, &HD5)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(151, &HE)
 
                 ' The top nibble of the ID goes in the low nibble of register 152, with 0xF0
                 ' forced into the high nibble. Example: ID 0xABC gives 152 = 0xFA and 153 = 0xBC.
@@ -752,18 +780,22 @@ Partial Friend Class FrmMain
                 datacheck(4) = val_MacReg
                 val_MacReg = (mac_id_legth And &HFF)
                 datacheck(5) = val_MacReg
-                SetFX3Register(152, datacheck(4))
-                SetFX3Register(153, datacheck(5))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(152, datacheck(4))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(153, datacheck(5))
             Else
                 MsgBox("Mac ID must be >= 0 and < 4096!")
                 Exit Sub
             End If
 
-            ' Register 225 is set to 1 only after all six ID bytes are written. btnEraseFactory
-            ' writes 0 to the same register.
+            ' Register 225 is set to 1 only after all six ID bytes are written and acknowledged.
+            ' btnEraseFactory writes 0 to the same register.
+            If result <> HIDCommand.ErrorCode.HID_ACK Then
+                MessageBoxHIDErrorCode(result, RequestType.Write)
+                Exit Sub
+            End If
             SetFX3Register(225, 1)
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
     End Sub
 

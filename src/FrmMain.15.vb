@@ -33,7 +33,7 @@ Partial Class FrmMain
             bytes = Encoding.UTF8.GetBytes(txtSendBytes.Text + vbCr)
             ' The loop splits the command, with its trailing carriage return, into pieces of at
             ' most 50 bytes. A 120-byte command goes out as 50, 50 and then 20 bytes.
-            While (i <= bytes.Length)
+            While (i < bytes.Length)
                 If (bytes.Length - i) < 50 Then
                     bytesToSend = bytes.Length - i
                 End If
@@ -270,13 +270,13 @@ Partial Class FrmMain
             End Try
 
             ' This line also runs when the inner block failed, so the serial line gets its echo
-            ' back. The outer Catch discards every exception without a message.
+            ' back. The outer Catch shows any exception.
             data = Encoding.UTF8.GetBytes("stty -F /dev/ttymxc0 -raw echo" + vbCr)
             Error_Code = WriteUart(0, data)
             Timer4.Enabled = True
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString())
         End Try
 
     End Sub

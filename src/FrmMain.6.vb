@@ -724,8 +724,10 @@ Partial Friend Class FrmMain
             Dim err As HIDCommand.ErrorCode
             ' Same layout as GetFrameRateFX3Register, using registers 18 (high) and 19 (low).
             err = GetFX3Register(18, tmp)
+            If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = (CUShort(tmp) << 8)
             err = GetFX3Register(19, tmp)
+            If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = frameRate + tmp
             Return True
         Catch ex As Exception

@@ -109,6 +109,7 @@ Partial Friend Class FrmMain
                     If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
                     MessageBoxHIDErrorCode(ErrCode, FrmMain.RequestType.Unspecified)
+                    Reader.Close()
                     Return 0
 
                 End While
@@ -592,6 +593,7 @@ Partial Friend Class FrmMain
             If FileLength > &H100000 Then
 
                 MsgBox("The image file is too big to fit in SPI EEPROM!")
+                Reader.Close()
                 Return 0
 
             End If
@@ -1008,8 +1010,8 @@ Partial Friend Class FrmMain
         lblBootProgress.Text = "Programming of Boot Programmer " + fx3Dev.GetFwErrorString(err)
         Application.DoEvents()
 
-        ' Only FAILED aborts here; other result codes carry on and return True.
-        If (err = FX3_FWDWNLOAD_ERROR_CODE.FAILED) Then Return False
+        ' Any result other than SUCCESS aborts here; its text is already on the label.
+        If (err <> FX3_FWDWNLOAD_ERROR_CODE.SUCCESS) Then Return False
 
         lblBootProgress.Text = "Waiting for Cypress Boot Programmer device to enumerate...."
         Application.DoEvents()
