@@ -291,7 +291,7 @@ Partial Friend Class FrmMain
                 FPGAImageReader = New BinaryReader(File.Open(txtFPGABitstream.Text, FileMode.Open))
                 DeviceInfo = GetDeviceSPILocation(HIDCommand.SPILocationDesc.FPGA)
                 datasize = CType(FPGAImageReader.BaseStream.Length, Integer)
-                If datasize + 256 > DeviceInfo.Size Then
+                If datasize > DeviceInfo.Size Then
                     MsgBox("FPGA file too big!")
                     FPGAImageReader.Close()
                     spiImageWriter.Close()
