@@ -781,7 +781,7 @@ Partial Friend Class FrmMain
             ' This is true whenever graph1 is Nothing, the checkbox is clear or its OutputType is
             ' PictureBox, and then a new DSVideoGraph replaces the old one. Only a graph already
             ' on the external window is reused for the external window.
-            If (graph1 Is Nothing) OrElse (Not cbxExternalWindow.Checked) OrElse (graph1.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow.Checked) Then
+            If (graph1 Is Nothing) OrElse (Not cbxExternalWindow.Checked) OrElse (graph1.OutputType = DSVideoGraph.WindowType.PictureBox) Then
                 If (form1 Is Nothing) AndAlso cbxExternalWindow.Checked Then
                     form1 = New frmVideo
                     form1.Text = "Video"
@@ -817,7 +817,7 @@ Partial Friend Class FrmMain
                 graph2.BreakTheGraph()
             End If
 
-            If (graph2 Is Nothing) OrElse (Not cbxExternalWindow2.Checked) OrElse (graph2.OutputType = DSVideoGraph.WindowType.PictureBox AndAlso cbxExternalWindow2.Checked) Then
+            If (graph2 Is Nothing) OrElse (Not cbxExternalWindow2.Checked) OrElse (graph2.OutputType = DSVideoGraph.WindowType.PictureBox) Then
                 If (form2 Is Nothing) AndAlso cbxExternalWindow2.Checked Then
                     form2 = New frmVideo
                     form2.Text = "Video"
