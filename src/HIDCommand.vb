@@ -813,7 +813,7 @@ Public Class HIDCommand
         End If
 
         ' Example: Answer(2) = 3 gives 2 data bytes, copied from Answer(4) and Answer(5).
-        DataLength = CInt(Answer(2) - 1)
+        DataLength = Answer(2) - 1
         ' With no data bytes, ReturnAnswerData keeps whatever the caller passed in.
         If DataLength <> 0 Then
             ReDim ReturnAnswerData(DataLength - 1)
