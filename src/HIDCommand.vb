@@ -801,7 +801,7 @@ Public Class HIDCommand
             Return ErrorCode.HID_NO_RESPONSE_OR_INVALID
         End If
         ' Status 0 is HID_ACK, and only then is data copied out.
-        If Answer(3) = 0 Then
+        If Answer(3) = ErrorCode.HID_ACK Then
             'ok , just continue
         ElseIf Answer(3) > MAXIMUM_FX3_ERROR_CODE Then
             'bad answer
