@@ -896,9 +896,7 @@ Public Class HIDCommand
     End Function
 
     Public Function BuildSetI2CRegister(ByVal I2CAddress As Byte, ByVal Register As Byte, ByVal Value As Byte) As Byte()
-        Dim Data As Byte() = New Byte() {Value}
-
-        Return BuildI2CWrite(I2CAddress, Register, Data)
+        Return BuildI2CWrite(I2CAddress, Register, New Byte() {Value})
 
     End Function
 
