@@ -761,7 +761,7 @@ Namespace GENIE1080P
 
         ''' <summary>
         ''' Gets the capture pin's stream configuration and reads the device's formats. A SelectedCap set before
-        ''' (F9: the choice made after an earlier build) is applied to the device before its pins are connected;
+        ''' (the choice made after an earlier build) is applied to the device before its pins are connected;
         ''' otherwise SelectedCap becomes the device's current format.
         ''' </summary>
         Private Sub ConfigureSource()
