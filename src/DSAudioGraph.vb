@@ -21,12 +21,12 @@ Public Class DSAudioGraph
 
     'Windows message identifier.
     Public Const VIDEO_STREAM_CONFIG_CAPS As Int32 = 128
-    Private D As Int32 = Convert.ToInt32("0X8000", 16)
+    Private WM_APP As Int32 = Convert.ToInt32("0X8000", 16)
     ''' <summary>
     ''' 0x8000 is WM_APP, so the graph message is WM_APP + 1 = 32769, a value in the application's
     ''' private range.
     ''' </summary>
-    Public WM_GRAPHNOTIFY As Integer = D + &H1
+    Public WM_GRAPHNOTIFY As Integer = WM_APP + &H1
     'how the current state of the graph
     Private _CurrentState As PlayState = PlayState.Stopped
 
