@@ -358,22 +358,22 @@ Public Class DSAudioGraph
                     ' Run is tried up to 10 times with no delay between tries, stopping at the
                     ' first call that does not throw. The last failure is shown by the catch below
                     ' and CurrentState stays unchanged.
-                    Dim STOP_TRIES As Integer = 10
-                    Dim SuccessedSTOP As Boolean = False
+                    Dim RUN_TRIES As Integer = 10
+                    Dim SuccessedRUN As Boolean = False
 
                     Do
                         Try
                             hr = Me.MediaControl.Run
                             Debug.WriteLine("Start capturing video data : " & DsError.GetErrorText(hr))
                             DsError.ThrowExceptionForHR(hr)
-                            SuccessedSTOP = True
+                            SuccessedRUN = True
                         Catch ex As Exception
                             Debug.WriteLine("Start capturing video data exception: " + ex.Message)
-                            If STOP_TRIES = 1 Then Throw
-                            SuccessedSTOP = False
+                            If RUN_TRIES = 1 Then Throw
+                            SuccessedRUN = False
                         End Try
-                        STOP_TRIES -= 1
-                    Loop While STOP_TRIES > 0 AndAlso Not SuccessedSTOP
+                        RUN_TRIES -= 1
+                    Loop While RUN_TRIES > 0 AndAlso Not SuccessedRUN
                     Me.CurrentState = PlayState.Running
                     Debug.WriteLine("The currentstate : " & Me.CurrentState.ToString)
                 End If
