@@ -474,17 +474,17 @@ Public Class DSAudioGraph
 
         Try
             Dim Length As Integer = 0
-            Dim AudioCapDevices As DsDevice() = DsDevice.GetDevicesOfCat(FilterCategory.AudioRendererCategory)
-            If Not AudioCapDevices Is Nothing Then
-                For Each DevAudioIn As DsDevice In AudioCapDevices
-                    If Not DevAudioIn Is Nothing Then
+            Dim AudioRendererDevices As DsDevice() = DsDevice.GetDevicesOfCat(FilterCategory.AudioRendererCategory)
+            If Not AudioRendererDevices Is Nothing Then
+                For Each DevAudioOut As DsDevice In AudioRendererDevices
+                    If Not DevAudioOut Is Nothing Then
                         If Length = 0 Then
                             ReDim ListAudio(1, 0)
                         Else
                             ReDim Preserve ListAudio(1, Length)
                         End If
-                        ListAudio(0, Length) = DevAudioIn.Name
-                        ListAudio(1, Length) = DevAudioIn.GetPropBagValue("CLSID")
+                        ListAudio(0, Length) = DevAudioOut.Name
+                        ListAudio(1, Length) = DevAudioOut.GetPropBagValue("CLSID")
                         Length += 1
                     End If
                 Next
