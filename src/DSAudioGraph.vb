@@ -21,12 +21,12 @@ Public Class DSAudioGraph
 
     'Windows message identifier.
     Public Const VIDEO_STREAM_CONFIG_CAPS As Int32 = 128
-    Private D As Int32 = Convert.ToInt32("0X8000", 16)
+    Private WM_APP As Int32 = Convert.ToInt32("0X8000", 16)
     ''' <summary>
     ''' 0x8000 is WM_APP, so the graph message is WM_APP + 1 = 32769, a value in the application's
     ''' private range.
     ''' </summary>
-    Public WM_GRAPHNOTIFY As Integer = D + &H1
+    Public WM_GRAPHNOTIFY As Integer = WM_APP + &H1
     'how the current state of the graph
     Private _CurrentState As PlayState = PlayState.Stopped
 
@@ -358,22 +358,22 @@ Public Class DSAudioGraph
                     ' Run is tried up to 10 times with no delay between tries, stopping at the
                     ' first call that does not throw. The last failure is shown by the catch below
                     ' and CurrentState stays unchanged.
-                    Dim STOP_TRIES As Integer = 10
-                    Dim SuccessedSTOP As Boolean = False
+                    Dim RUN_TRIES As Integer = 10
+                    Dim SuccessedRUN As Boolean = False
 
                     Do
                         Try
                             hr = Me.MediaControl.Run
                             Debug.WriteLine("Start capturing video data : " & DsError.GetErrorText(hr))
                             DsError.ThrowExceptionForHR(hr)
-                            SuccessedSTOP = True
+                            SuccessedRUN = True
                         Catch ex As Exception
                             Debug.WriteLine("Start capturing video data exception: " + ex.Message)
-                            If STOP_TRIES = 1 Then Throw
-                            SuccessedSTOP = False
+                            If RUN_TRIES = 1 Then Throw
+                            SuccessedRUN = False
                         End Try
-                        STOP_TRIES -= 1
-                    Loop While STOP_TRIES > 0 AndAlso Not SuccessedSTOP
+                        RUN_TRIES -= 1
+                    Loop While RUN_TRIES > 0 AndAlso Not SuccessedRUN
                     Me.CurrentState = PlayState.Running
                     Debug.WriteLine("The currentstate : " & Me.CurrentState.ToString)
                 End If
@@ -474,17 +474,17 @@ Public Class DSAudioGraph
 
         Try
             Dim Length As Integer = 0
-            Dim AudioCapDevices As DsDevice() = DsDevice.GetDevicesOfCat(FilterCategory.AudioRendererCategory)
-            If Not AudioCapDevices Is Nothing Then
-                For Each DevAudioIn As DsDevice In AudioCapDevices
-                    If Not DevAudioIn Is Nothing Then
+            Dim AudioRendererDevices As DsDevice() = DsDevice.GetDevicesOfCat(FilterCategory.AudioRendererCategory)
+            If Not AudioRendererDevices Is Nothing Then
+                For Each DevAudioOut As DsDevice In AudioRendererDevices
+                    If Not DevAudioOut Is Nothing Then
                         If Length = 0 Then
                             ReDim ListAudio(1, 0)
                         Else
                             ReDim Preserve ListAudio(1, Length)
                         End If
-                        ListAudio(0, Length) = DevAudioIn.Name
-                        ListAudio(1, Length) = DevAudioIn.GetPropBagValue("CLSID")
+                        ListAudio(0, Length) = DevAudioOut.Name
+                        ListAudio(1, Length) = DevAudioOut.GetPropBagValue("CLSID")
                         Length += 1
                     End If
                 Next
