@@ -379,7 +379,7 @@ Partial Class FrmMain
         ' The array has 128 slots (0 to 127). The loop visits every slot until MemberIndex reaches
         ' 128, not only the slots that FindDeviceFromGuid filled.
         Dim DevicePathName(127) As String
-        Dim deviceInfoSet As System.Guid
+        Dim hidGuid As System.Guid
         Dim Result As Boolean
         Dim MemberIndex As Int32
         Dim myHandle As Microsoft.Win32.SafeHandles.SafeFileHandle = Nothing
@@ -390,15 +390,15 @@ Partial Class FrmMain
 
             '  Get the GUID for all system HIDs.
 
-            ' Returns: the GUID in deviceInfoSet.
+            ' Returns: the GUID in hidGuid.
             ' ***
-            Call Hid.HidD_GetHidGuid(deviceInfoSet)
+            Call Hid.HidD_GetHidGuid(hidGuid)
             DebugWriteLine(MyDebugging.ResultOfAPICall("GetHidGuid"))
-            DebugWriteLine("  GUID for system HIDs: " & deviceInfoSet.ToString)
+            DebugWriteLine("  GUID for system HIDs: " & hidGuid.ToString)
 
             ' Fill an array with the device path names of devices that match the requested GUID.
 
-            Result = MyDeviceManagement.FindDeviceFromGuid(deviceInfoSet, DevicePathName)
+            Result = MyDeviceManagement.FindDeviceFromGuid(hidGuid, DevicePathName)
 
             If (Result = True) Then
                 'Connect to GENIE Module ONLY
@@ -473,7 +473,7 @@ Partial Class FrmMain
         ' The array has 128 slots. The loop stops at the first accepted interface or after slot
         ' 127.
         Dim DevicePathName(127) As String
-        Dim deviceInfoSet As System.Guid
+        Dim hidGuid As System.Guid
         Dim Result As Boolean
         Dim MemberIndex As Int32
         Dim ProductString As String
@@ -489,14 +489,14 @@ Partial Class FrmMain
             ' API function: HidD_GetHidGuid
             '  Get the GUID for all system HIDs.
 
-            '  Returns: deviceInfoSet() as the GUID.
+            '  Returns: hidGuid() as the GUID.
             ' ***
-            Call Hid.HidD_GetHidGuid(deviceInfoSet)
+            Call Hid.HidD_GetHidGuid(hidGuid)
             DebugWriteLine(MyDebugging.ResultOfAPICall("GetHidGuid"))
-            DebugWriteLine("  GUID for system HIDs: " & deviceInfoSet.ToString)
+            DebugWriteLine("  GUID for system HIDs: " & hidGuid.ToString)
 
             ' Fill an array with the device path names of devices that match the requested GUID.
-            Result = MyDeviceManagement.FindDeviceFromGuid(deviceInfoSet, DevicePathName)
+            Result = MyDeviceManagement.FindDeviceFromGuid(hidGuid, DevicePathName)
             If (Result = True) Then
 
                 ' A Do loop converts each array element's name to a handle until the device is found.
@@ -696,7 +696,7 @@ Partial Class FrmMain
                 End Try
                 ' The notification is tied to myDevicePathName, the accepted mi_02 or mi_04
                 ' interface, not to the first matching device.
-                Result = MyDeviceManagement.RegisterForDeviceNotifications(myDevicePathName, FrmMy.Handle, deviceInfoSet, deviceNotificationHandle)
+                Result = MyDeviceManagement.RegisterForDeviceNotifications(myDevicePathName, FrmMy.Handle, hidGuid, deviceNotificationHandle)
                 DebugWriteLine("RegisterForDeviceNotifications = " & Result)
 
                 ' The  Capabilities method retrieves the device's Capabilities.
