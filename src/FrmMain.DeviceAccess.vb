@@ -585,19 +585,19 @@ Partial Friend Class FrmMain
             ' Registers 31, 32 and 33 form a 24-bit big-endian value. For example, 0x01, 0x02 and
             ' 0x03 give 65536 + 512 + 3 = 66051. Byte times Integer is computed as Integer, so 255
             ' * 65536 cannot overflow.
-            err = GetFX3Register(31, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_LINE_RATE_MSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = tmp * 256 * 256
             Else
                 Return False
             End If
-            err = GetFX3Register(32, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_LINE_RATE, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = LineRate + tmp * 256
             Else
                 Return False
             End If
-            err = GetFX3Register(33, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_LINE_RATE_LSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = LineRate + tmp
             Else
@@ -707,10 +707,10 @@ Partial Friend Class FrmMain
             Dim err As HIDCommand.ErrorCode
             ' Register 9 is the high byte and register 10 the low byte. The value is returned as
             ' read, with no line-rate arithmetic.
-            err = GetFX3Register(9, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_FRAME_RATE_MSB, tmp)
             If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = (CUShort(tmp) << 8)
-            err = GetFX3Register(10, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_FRAME_RATE_LSB, tmp)
             If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = frameRate + tmp
             Return True
@@ -725,10 +725,10 @@ Partial Friend Class FrmMain
             frameRate = 0
             Dim err As HIDCommand.ErrorCode
             ' Same layout as GetFrameRateFX3Register, using registers 18 (high) and 19 (low).
-            err = GetFX3Register(18, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_FRAME_RATE_MSB_2, tmp)
             If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = (CUShort(tmp) << 8)
-            err = GetFX3Register(19, tmp)
+            err = GetFX3Register(HIDCommand.FX3Register.REG_FRAME_RATE_LSB_2, tmp)
             If err <> HIDCommand.ErrorCode.HID_ACK Then Return False
             frameRate = frameRate + tmp
             Return True
