@@ -557,13 +557,13 @@ Partial Friend Class FrmMain
             Dim err As HIDCommand.ErrorCode
             ' FPGA control 3 holds a 16-bit line rate: register 1 is the low byte and register 2
             ' the high byte. For example, 0x34 and 0x12 give 0x1234 = 4660.
-            err = GetFPGARegister(3, 1, tmp)
+            err = GetFPGARegister(3, HIDCommand.FPGAStatRegister.LineRatesLSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = tmp
             Else
                 Return False
             End If
-            err = GetFPGARegister(3, 2, tmp)
+            err = GetFPGARegister(3, HIDCommand.FPGAStatRegister.LineRatesMSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = LineRate + (CUShort(tmp) << 8)
             Else
@@ -614,13 +614,13 @@ Partial Friend Class FrmMain
         Dim tmp As Byte
         Try
             Dim err As HIDCommand.ErrorCode
-            err = GetFPGARegister(3, 1, tmp)
+            err = GetFPGARegister(3, HIDCommand.FPGAStatRegister.LineRatesLSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = tmp
             Else
                 Return False
             End If
-            err = GetFPGARegister(3, 2, tmp)
+            err = GetFPGARegister(3, HIDCommand.FPGAStatRegister.LineRatesMSB, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = LineRate + (CUShort(tmp) << 8)
             Else
@@ -630,7 +630,7 @@ Partial Friend Class FrmMain
             ' Register 16 is appended as an extra low byte, so the result is the 16-bit line rate
             ' times 256. For example, 0x1234 and 0x80 give 0x123480 = 1193088.
             ' GetFrameRateSPIPrecise divides 256 by this value to undo the scaling.
-            err = GetFPGARegister(3, 16, tmp)
+            err = GetFPGARegister(3, HIDCommand.FPGAStatRegister.LineRatesFract, tmp)
             If (err = HIDCommand.ErrorCode.HID_ACK) Then
                 LineRate = CDbl(CULng(LineRate) << 8) + tmp
             Else
