@@ -249,14 +249,14 @@ Partial Friend Class FrmMain
         pgsSPIFlashUpdate.Visible = True
         EnableLog = False
         Try
-            Dim myOpenFileDialog As New SaveFileDialog
-            myOpenFileDialog.Title = "Select FX3 image file name"
-            myOpenFileDialog.Filter = "(*.img)|*.img"
-            If myOpenFileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            Dim mySaveFileDialog As New SaveFileDialog
+            mySaveFileDialog.Title = "Select FX3 image file name"
+            mySaveFileDialog.Filter = "(*.img)|*.img"
+            If mySaveFileDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
                 lblFX3EEPROMProg.Text = "Reading..."
                 ' SPILocationSaveAs reports its own failures; a success message appears only when
                 ' it returns True.
-                If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FX3), pgsSPIFlashUpdate, myOpenFileDialog.FileName) Then
+                If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FX3), pgsSPIFlashUpdate, mySaveFileDialog.FileName) Then
                     MsgBox("FX3 firmware read from EEPROM!")
                 End If
             Else
@@ -529,10 +529,10 @@ Partial Friend Class FrmMain
         Try
             ' A SaveFileDialog is used here because the region is read from flash and written to
             ' the chosen file.
-            Dim myOpenFileDialog As New SaveFileDialog
-            myOpenFileDialog.Title = "Select FPGA binary bitstream file to save data to"
-            myOpenFileDialog.Filter = "(*.bin)|*.bin|(*.bit)|*.bit"
-            If myOpenFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            Dim mySaveFileDialog As New SaveFileDialog
+            mySaveFileDialog.Title = "Select FPGA binary bitstream file to save data to"
+            mySaveFileDialog.Filter = "(*.bin)|*.bin|(*.bit)|*.bit"
+            If mySaveFileDialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
                 'first stop FPGA downloading and boot normally
                 Dim ecode As ErrorCode = StopFPGADownload()
@@ -544,11 +544,11 @@ Partial Friend Class FrmMain
                 End If
                 lblFPGAUpdateProg.Text = "Reading..."
                 If (cbxAddressOffset.Checked) Then
-                    If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FPGA2), pgsSPIFPGAUpdate, myOpenFileDialog.FileName) Then
+                    If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FPGA2), pgsSPIFPGAUpdate, mySaveFileDialog.FileName) Then
                         MsgBox("FPGA bitstream Read!")
                     End If
                 Else
-                    If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FPGA), pgsSPIFPGAUpdate, myOpenFileDialog.FileName) Then
+                    If SPILocationSaveAs(GetDeviceSPILocation(SPILocationDesc.FPGA), pgsSPIFPGAUpdate, mySaveFileDialog.FileName) Then
                         MsgBox("FPGA bitstream Read!")
                     End If
                 End If
