@@ -254,15 +254,15 @@ Partial Class FrmMain
             Case HDMIRxMap.CP
                 Return ADV_I2C_ADDRESS_CP_2
             Case HDMIRxMap.SDP
-                Return &H90
+                Return ADV_I2C_ADDRESS_SDP_2
             Case HDMIRxMap.SDPIO
-                Return &H94
+                Return ADV_I2C_ADDRESS_SDPIO_2
             Case HDMIRxMap.AVLINK
-                Return &H84
+                Return ADV_I2C_ADDRESS_AVLINK_2
             Case HDMIRxMap.AFE
-                Return &H4C
+                Return ADV_I2C_ADDRESS_AFE_2
             Case HDMIRxMap.VDP
-                Return &H48
+                Return ADV_I2C_ADDRESS_VDP_2
 
             Case Else
                 Throw New Exception("GetGUISelectedHMDIRxMapAddress: cbxHDMIRxMap as an invalid index!:")
