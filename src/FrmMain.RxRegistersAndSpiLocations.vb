@@ -369,10 +369,10 @@ Partial Class FrmMain
                 Return Nothing
             End If
 
-            Dim err As ErrorCode = GetFX3Register(2, EPROMMake)
+            Dim err As ErrorCode = GetFX3Register(FX3Register.SPIType, EPROMMake)
 
             If err = ErrorCode.HID_ACK Then
-                If EPROMMake = 0 Then
+                If EPROMMake = EEPROM.M25P40 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInM25P40
                     ElseIf Location = SPILocationDesc.FX3 Then
@@ -383,7 +383,7 @@ Partial Class FrmMain
                         MsgBox("Invalid SPI location!")
                         Return Nothing
                     End If
-                ElseIf EPROMMake = 1 Then
+                ElseIf EPROMMake = EEPROM.M25P80 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInM25P80
                     ElseIf Location = SPILocationDesc.FX3 Then
@@ -394,7 +394,7 @@ Partial Class FrmMain
                         MsgBox("Invalid SPI location!")
                         Return Nothing
                     End If
-                ElseIf EPROMMake = 2 Then
+                ElseIf EPROMMake = EEPROM.W25Q16 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInW25Q16
                     ElseIf Location = SPILocationDesc.FX3 Then
