@@ -29,7 +29,7 @@ Partial Friend Class FrmMain
             frameRate = 0
             ' Register 0x09 holds the high byte and 0x0A the low byte. For example, 0x01 and 0x2C
             ' give 0x012C, which is 300.
-            ErrorCode = GetFX3Register(&H9, FX3RegisterValue)
+            ErrorCode = GetFX3Register(FX3Register.REG_FRAME_RATE_MSB, FX3RegisterValue)
             If ErrorCode = ErrorCode.HID_ACK Then
                 ' CUShort must come before the shift; a Byte shifted by 8 in Visual Basic has its
                 ' shift count masked to 0, so the high byte would never move up.
@@ -40,7 +40,7 @@ Partial Friend Class FrmMain
                 ' callers must ignore it on False.
                 Return False
             End If
-            ErrorCode = GetFX3Register(&HA, FX3RegisterValue)
+            ErrorCode = GetFX3Register(FX3Register.REG_FRAME_RATE_LSB, FX3RegisterValue)
             If ErrorCode = ErrorCode.HID_ACK Then
                 ' The low byte of frameRate is still zero after the shift, so adding one byte
                 ' cannot carry or overflow the UShort.

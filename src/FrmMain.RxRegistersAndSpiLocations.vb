@@ -344,13 +344,13 @@ Partial Class FrmMain
     Public Function StopFPGADownload() As ErrorCode
         Dim ButtonsStatus As Byte
 
-        Dim err As ErrorCode = GetFX3Register(4, ButtonsStatus)
+        Dim err As ErrorCode = GetFX3Register(FX3Register.GeneralRegister, ButtonsStatus)
         If err = ErrorCode.HID_ACK Then
             ButtonsStatus = ButtonsStatus Or 1
         Else
             Return err
         End If
-        err = SetFX3Register(4, ButtonsStatus)
+        err = SetFX3Register(FX3Register.GeneralRegister, ButtonsStatus)
 
         Return err
 
