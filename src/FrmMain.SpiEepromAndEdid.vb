@@ -101,11 +101,11 @@ Partial Friend Class FrmMain
                 ErrCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
                 ' Zero ends the loop. HID_BUSY resends at once, with no delay and no retry limit.
                 ' Any other code is reported and ends the method with False.
-                While ErrCode <> 0
+                While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                     ErrCode = WriteSPIEEPROM(CurrentAddress, Chunk)
 
-                    If ErrCode = 0 Then Continue While
+                    If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                     If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
@@ -153,11 +153,11 @@ Partial Friend Class FrmMain
                         '--------------------------------------------------------------------------------------------------------------
                         ErrCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
 
-                        While ErrCode <> 0
+                        While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                             ErrCode = WriteSPIEEPROM(CurrentAddress, Chunk)
 
-                            If ErrCode = 0 Then Continue While
+                            If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                             If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
@@ -268,7 +268,7 @@ Partial Friend Class FrmMain
                 Cmd = System.Text.Encoding.UTF8.GetBytes(Cmdstr)
 
                 ErrCode = WriteUart(0, Cmd)
-                If ErrCode <> 0 Then
+                If ErrCode <> HIDCommand.ErrorCode.HID_ACK Then
                     MessageBoxHIDErrorCode(ErrCode, FrmMain.RequestType.Unspecified)
                     Return 0
                 End If
@@ -308,11 +308,11 @@ Partial Friend Class FrmMain
 
                         ' Same retry rule as the SPI writes: zero ends the loop, HID_BUSY resends
                         ' at once, and any other code ends the method with False.
-                        While ErrCode <> 0
+                        While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                             ErrCode = WriteUart(0, Chunk)
 
-                            If ErrCode = 0 Then Continue While
+                            If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                             If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
@@ -399,11 +399,11 @@ Partial Friend Class FrmMain
                     If Bytecount > 0 Then
 
                         Dim ErrCode As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
-                        While ErrCode <> 0
+                        While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                             ErrCode = ReadSPIEEPROM(Address, Bytecount, Chunk)
 
-                            If ErrCode = 0 Then Continue While
+                            If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
                             If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
                             MessageBoxHIDErrorCode(ErrCode, FrmMain.RequestType.Unspecified)
@@ -478,11 +478,11 @@ Partial Friend Class FrmMain
                 ' Starting at HID_BUSY only forces the first pass through the loop. A real busy
                 ' answer resends the erase at once.
                 Dim ErrCode As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_BUSY
-                While ErrCode <> 0
+                While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                     ErrCode = EraseSPISector(Sector)
 
-                    If ErrCode = 0 Then Continue While
+                    If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                     If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
@@ -527,11 +527,11 @@ Partial Friend Class FrmMain
             For SectorCount As UInt32 = 0 To NumberOfSectors - 1
 
                 Dim ErrCode As HIDCommand.ErrorCode = HIDCommand.ErrorCode.HID_BUSY
-                While ErrCode <> 0
+                While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                     ErrCode = EraseSPISector(Sector)
 
-                    If ErrCode = 0 Then Continue While
+                    If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                     If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
@@ -644,11 +644,11 @@ Partial Friend Class FrmMain
                         ErrCode = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
                         ' Zero ends the loop, HID_BUSY resends at once with no limit, and any
                         ' other code is reported and returns False.
-                        While ErrCode <> 0
+                        While ErrCode <> HIDCommand.ErrorCode.HID_ACK
 
                             ErrCode = WriteSPIEEPROM(Address, Chunk)
 
-                            If ErrCode = 0 Then Continue While
+                            If ErrCode = HIDCommand.ErrorCode.HID_ACK Then Continue While
 
                             If ErrCode = HIDCommand.ErrorCode.HID_BUSY Then Continue While
 
