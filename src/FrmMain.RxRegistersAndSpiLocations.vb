@@ -511,7 +511,7 @@ Partial Class FrmMain
                     My.Application.DoEvents()
                     Thread.Sleep(1)
 
-                    Dim SizeToRead As Integer = 59
+                    Dim SizeToRead As Integer = MAXIMUM_SPI_READ_SIZE
                     ' The last chunk is clamped to what remains, e.g. Size 100 reads 59 then 41.
                     If AddressIncrement + SizeToRead > SPILocation.Size Then
                         SizeToRead = SPILocation.Size - AddressIncrement
@@ -603,7 +603,7 @@ Partial Class FrmMain
                     Dim SizeRead As Integer = 0
                     ' The final read may return fewer than 59 bytes. Only SizeRead bytes are
                     ' requested from the device and compared.
-                    SizeRead = BinReader.Read(DataFromFile, 0, 59)
+                    SizeRead = BinReader.Read(DataFromFile, 0, MAXIMUM_SPI_READ_SIZE)
                     If SizeRead > 0 Then
                         Dim err As ErrorCode = ErrorCode.HID_NO_RESPONSE_OR_INVALID
                         While err <> ErrorCode.HID_ACK

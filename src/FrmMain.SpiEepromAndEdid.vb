@@ -129,7 +129,7 @@ Partial Friend Class FrmMain
                     'Read a chunk from the file
                     '------------------------------------------------------------------------------------------------------------------
                     Dim ByteRead As Integer = 0
-                    ByteRead = Reader.Read(Chunk, 0, 56)
+                    ByteRead = Reader.Read(Chunk, 0, HIDCommand.MAXIMUM_SPI_WRITE_SIZE)
 
                     '------------------------------------------------------------------------------------------------------------------
                     'Close to the end of the file, it is possible that the 56 bytes Chunk is not full
@@ -283,7 +283,7 @@ Partial Friend Class FrmMain
                     'Read a chunk from the file
                     '------------------------------------------------------------------------------------------------------------------
                     Dim ByteRead As Integer = 0
-                    ByteRead = Reader.Read(Chunk, 0, 50)
+                    ByteRead = Reader.Read(Chunk, 0, HIDCommand.MAXIMUM_UART_WRITE_SIZE)
 
                     '------------------------------------------------------------------------------------------------------------------
                     'Close to the end of the file, it is possible that the 50 bytes Chunk is not full
@@ -389,7 +389,7 @@ Partial Friend Class FrmMain
                     'Sleep a little...
                     System.Threading.Thread.Sleep(1)
 
-                    Dim Bytecount As Integer = 59
+                    Dim Bytecount As Integer = HIDCommand.MAXIMUM_SPI_READ_SIZE
                     ' Clamps the last request so the file is exactly size bytes long. Example: 2
                     ' MB is 35,544 reads of 59 bytes (2,097,096 bytes) plus a final read of 56.
                     ' For 1 MB the final read is 28 bytes.
@@ -622,7 +622,7 @@ Partial Friend Class FrmMain
                     'Read a chunk from the file
                     '------------------------------------------------------------------------------------------------------------------
                     Dim ByteRead As Integer = 0
-                    ByteRead = Reader.Read(Chunk, 0, 56)
+                    ByteRead = Reader.Read(Chunk, 0, HIDCommand.MAXIMUM_SPI_WRITE_SIZE)
 
                     '------------------------------------------------------------------------------------------------------------------
                     'Close to the end of the file, it is possible that the 56 bytes Chunk is not full
