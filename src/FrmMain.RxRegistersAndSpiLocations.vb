@@ -68,7 +68,7 @@ Partial Class FrmMain
                         AddStringToLogProg("Programming device into HD2USB3.", Color.Black)
                         Dim err_code As ErrorCode = SetFX3Register(&H65, &H1)
 
-                        err_code = SetFX3Register(&HF0, &H1)
+                        err_code = SetFX3Register(FX3Command.FX3_CMD_SAVE_CONFIG, &H1)
                         VBLibraries.Utils.BaseUtility.Time.Wait(3000)
 
                         AddStringToLogProg("Reset device.", Color.Black)
