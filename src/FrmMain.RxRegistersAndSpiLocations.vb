@@ -68,7 +68,7 @@ Partial Class FrmMain
                         AddStringToLogProg("Programming device into HD2USB3.", Color.Black)
                         Dim err_code As ErrorCode = SetFX3Register(&H65, &H1)
 
-                        err_code = SetFX3Register(&HF0, &H1)
+                        err_code = SetFX3Register(FX3Command.FX3_CMD_SAVE_CONFIG, &H1)
                         VBLibraries.Utils.BaseUtility.Time.Wait(3000)
 
                         AddStringToLogProg("Reset device.", Color.Black)
@@ -254,15 +254,15 @@ Partial Class FrmMain
             Case HDMIRxMap.CP
                 Return ADV_I2C_ADDRESS_CP_2
             Case HDMIRxMap.SDP
-                Return &H90
+                Return ADV_I2C_ADDRESS_SDP_2
             Case HDMIRxMap.SDPIO
-                Return &H94
+                Return ADV_I2C_ADDRESS_SDPIO_2
             Case HDMIRxMap.AVLINK
-                Return &H84
+                Return ADV_I2C_ADDRESS_AVLINK_2
             Case HDMIRxMap.AFE
-                Return &H4C
+                Return ADV_I2C_ADDRESS_AFE_2
             Case HDMIRxMap.VDP
-                Return &H48
+                Return ADV_I2C_ADDRESS_VDP_2
 
             Case Else
                 Throw New Exception("GetGUISelectedHMDIRxMapAddress: cbxHDMIRxMap as an invalid index!:")
@@ -344,13 +344,13 @@ Partial Class FrmMain
     Public Function StopFPGADownload() As ErrorCode
         Dim ButtonsStatus As Byte
 
-        Dim err As ErrorCode = GetFX3Register(4, ButtonsStatus)
+        Dim err As ErrorCode = GetFX3Register(FX3Register.GeneralRegister, ButtonsStatus)
         If err = ErrorCode.HID_ACK Then
             ButtonsStatus = ButtonsStatus Or 1
         Else
             Return err
         End If
-        err = SetFX3Register(4, ButtonsStatus)
+        err = SetFX3Register(FX3Register.GeneralRegister, ButtonsStatus)
 
         Return err
 
@@ -369,10 +369,10 @@ Partial Class FrmMain
                 Return Nothing
             End If
 
-            Dim err As ErrorCode = GetFX3Register(2, EPROMMake)
+            Dim err As ErrorCode = GetFX3Register(FX3Register.SPIType, EPROMMake)
 
             If err = ErrorCode.HID_ACK Then
-                If EPROMMake = 0 Then
+                If EPROMMake = EEPROM.M25P40 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInM25P40
                     ElseIf Location = SPILocationDesc.FX3 Then
@@ -383,7 +383,7 @@ Partial Class FrmMain
                         MsgBox("Invalid SPI location!")
                         Return Nothing
                     End If
-                ElseIf EPROMMake = 1 Then
+                ElseIf EPROMMake = EEPROM.M25P80 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInM25P80
                     ElseIf Location = SPILocationDesc.FX3 Then
@@ -394,7 +394,7 @@ Partial Class FrmMain
                         MsgBox("Invalid SPI location!")
                         Return Nothing
                     End If
-                ElseIf EPROMMake = 2 Then
+                ElseIf EPROMMake = EEPROM.W25Q16 Then
                     If Location = SPILocationDesc.EDID Then
                         Return CommandBuilder.EDIDInW25Q16
                     ElseIf Location = SPILocationDesc.FX3 Then
@@ -511,7 +511,7 @@ Partial Class FrmMain
                     My.Application.DoEvents()
                     Thread.Sleep(1)
 
-                    Dim SizeToRead As Integer = 59
+                    Dim SizeToRead As Integer = MAXIMUM_SPI_READ_SIZE
                     ' The last chunk is clamped to what remains, e.g. Size 100 reads 59 then 41.
                     If AddressIncrement + SizeToRead > SPILocation.Size Then
                         SizeToRead = SPILocation.Size - AddressIncrement
@@ -603,7 +603,7 @@ Partial Class FrmMain
                     Dim SizeRead As Integer = 0
                     ' The final read may return fewer than 59 bytes. Only SizeRead bytes are
                     ' requested from the device and compared.
-                    SizeRead = BinReader.Read(DataFromFile, 0, 59)
+                    SizeRead = BinReader.Read(DataFromFile, 0, MAXIMUM_SPI_READ_SIZE)
                     If SizeRead > 0 Then
                         Dim err As ErrorCode = ErrorCode.HID_NO_RESPONSE_OR_INVALID
                         While err <> ErrorCode.HID_ACK
