@@ -166,10 +166,7 @@ Partial Friend Class FrmMain
         Dim BoardVersionX As Integer = 0
         Dim BoardVersionY As Integer = 0
         Dim BoardRev As Integer = 0
-        Dim resolution As String
         Dim bytewise(6) As Byte
-        Dim bytewiseString As String
-        Dim AppVers As String
         Dim AppVersByte(3) As Byte
         Dim Bytewise1(4) As Byte
         Dim AVersW As Byte
@@ -282,9 +279,7 @@ Partial Friend Class FrmMain
                     GetFX3Register(22, AppVersByte(1))
                     GetFX3Register(23, AppVersByte(2))
                     If AppVersByte(0) <> 0 Or AppVersByte(1) <> 0 Or AppVersByte(2) <> 0 Then
-                        AppVers = $"{AppVersByte(0)}.{AppVersByte(1)}.{AppVersByte(2)}"
-
-                        lblAppVersion.Text = AppVers
+                        lblAppVersion.Text = $"{AppVersByte(0)}.{AppVersByte(1)}.{AppVersByte(2)}"
                     End If
                 End If
             End If
@@ -574,8 +569,7 @@ Partial Friend Class FrmMain
                     ' address below needs just one nonzero byte. If the test fails, the label
                     ' keeps its earlier text.
                     If bytewise(0) <> 0 And bytewise(1) <> 0 And bytewise(2) <> 0 And bytewise(3) <> 0 And bytewise(4) <> 0 And bytewise(5) <> 0 Then
-                        bytewiseString = String.Format("{0:X2}:{1:X2}:{2:X2}:{3:X2}:{4:X2}:{5:X2}", bytewise(0), bytewise(1), bytewise(2), bytewise(3), bytewise(4), bytewise(5))
-                        lblMacAddress.Text = bytewiseString
+                        lblMacAddress.Text = String.Format("{0:X2}:{1:X2}:{2:X2}:{3:X2}:{4:X2}:{5:X2}", bytewise(0), bytewise(1), bytewise(2), bytewise(3), bytewise(4), bytewise(5))
                     End If
                     'Add IP Address
                     GetFX3Register(144, Bytewise1(0))
@@ -583,8 +577,7 @@ Partial Friend Class FrmMain
                     GetFX3Register(146, Bytewise1(2))
                     GetFX3Register(147, Bytewise1(3))
                     If Bytewise1(0) <> 0 Or Bytewise1(1) <> 0 Or Bytewise1(2) <> 0 Or Bytewise1(3) <> 0 Then
-                        resolution = String.Format("{0}.{1}.{2}.{3}", Bytewise1(0), Bytewise1(1), Bytewise1(2), Bytewise1(3))
-                        lblIpAddress.Text = resolution
+                        lblIpAddress.Text = String.Format("{0}.{1}.{2}.{3}", Bytewise1(0), Bytewise1(1), Bytewise1(2), Bytewise1(3))
                     End If
                 End If
             End If
