@@ -366,14 +366,14 @@ Partial Friend Class FrmMain
                     If Vid1.Locked Then
                         If GetFrameRateFX3Register(framerate) Then
                             If framerate > 0 Then
-                                AVersZ = AVersZ & $"@{CDbl(framerate):0.00}"
+                                AVersZ = AVersZ & $"@{framerate:0.00}"
                             End If
                         End If
                     End If
                     If Vid2.Locked Then
                         If GetFrameRateFX3Register2(framerate2) Then
                             If framerate2 > 0 Then
-                                AVersA = AVersA & $"@{CDbl(framerate2):0.00}"
+                                AVersA = AVersA & $"@{framerate2:0.00}"
                             End If
                         End If
                     End If
@@ -381,7 +381,7 @@ Partial Friend Class FrmMain
                     If Vid1.Locked Then
                         If GetFrameRateSPI(Vid1, framerate) Then
                             If framerate > 0 Then
-                                AVersZ = AVersZ & $"@{CDbl(framerate):0.00}"
+                                AVersZ = AVersZ & $"@{framerate:0.00}"
                             End If
                         End If
                     End If
@@ -411,14 +411,14 @@ Partial Friend Class FrmMain
                                     Vid1.TotalLine = 1125
                                     Vid1.ActiveLinesF0 = 1080
                                     framerate = 23.98
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate):0.00}"
+                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
 
                                 ElseIf Vid1.ActivesPixel = 1280 AndAlso freq < 18000 Then
 
                                     Vid1.TotalLine = 750
                                     Vid1.ActiveLinesF0 = 720
                                     framerate = 23.98
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate):0.00}"
+                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
                                 End If
 
                             End If
@@ -438,10 +438,10 @@ Partial Friend Class FrmMain
 
                                     ' These frame rate registers hold hundredths, so 5994 is shown
                                     ' as 59.94.
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate / 100):0.00}"
+                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate / 100:0.00}"
 
                                     GetLineRatePreciseFX3(LineRate)
-                                    AVersY = $"{CDbl(LineRate):0.00}"
+                                    AVersY = $"{LineRate:0.00}"
 
                                 End If
                             End If
@@ -451,7 +451,7 @@ Partial Friend Class FrmMain
                     If Vid2.Locked Then
                         If GetFrameRateFX32(framerate2) Then
                             If framerate2 > 0 Then
-                                AVersA = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}@{CDbl(framerate2 / 100):0.00}"
+                                AVersA = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}@{framerate2 / 100:0.00}"
                             End If
                         End If
                     End If
@@ -460,7 +460,7 @@ Partial Friend Class FrmMain
                     If MyHid.DeviceAttributes.ProductID = 9 _
                         Or MyHid.DeviceAttributes.ProductID = 10 Then
 
-                        AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{CDbl(framerate):0.00}"
+                        AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
 
                     ElseIf GetLineRate(LineRate) Then
 
