@@ -157,8 +157,8 @@ Partial Friend Class FrmMain
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         ' The logging flags are saved here and restored in Finally so the once-per-tick register
         ' polling does not flood the log. They are restored even when a read throws.
-        Dim tmp As Boolean = EnableLog
-        Dim tmp2 As Boolean = EnableDebugConsoleWrite
+        Dim savedEnableLog As Boolean = EnableLog
+        Dim savedDebugConsoleWrite As Boolean = EnableDebugConsoleWrite
         Dim lastHidState As Boolean = False
         Dim bFlashModuleAvailable As Byte
         Dim FpgaVersionX As Byte = 0
@@ -166,16 +166,16 @@ Partial Friend Class FrmMain
         Dim BoardVersionX As Integer = 0
         Dim BoardVersionY As Integer = 0
         Dim BoardRev As Integer = 0
-        Dim bytewise(6) As Byte
+        Dim macBytes(6) As Byte
         Dim AppVersByte(3) As Byte
-        Dim Bytewise1(4) As Byte
-        Dim AVersW As Byte
-        Dim AVersX As Byte
-        Dim AVersY As String
-        Dim AVersZ As String
-        Dim AVersA As String
-        Dim DeviceStatus As Byte
-        Dim PipYA() As Byte
+        Dim ipBytes(4) As Byte
+        Dim fx3VersionMajor As Byte
+        Dim fx3VersionMinor As Byte
+        Dim labelText As String
+        Dim inputText As String
+        Dim input2Text As String
+        Dim registerValue As Byte
+        Dim pipBytes() As Byte
         Dim vErr As ErrorCode
         Dim Vid1, Vid2 As VideoFormat
         Dim valid3 As Boolean
@@ -191,13 +191,13 @@ Partial Friend Class FrmMain
             End If
 
             ' recheck FX3 version
-            AVersW = 0
-            AVersX = 0
-            AVersY = "FX3 Not Detected"
-            AVersZ = "FX3 Not Detected"
-            AVersA = "FX3 Not Detected"
-            DeviceStatus = 0
-            PipYA = New Byte(2) {}
+            fx3VersionMajor = 0
+            fx3VersionMinor = 0
+            labelText = "FX3 Not Detected"
+            inputText = "FX3 Not Detected"
+            input2Text = "FX3 Not Detected"
+            registerValue = 0
+            pipBytes = New Byte(2) {}
 
             EnableLog = False  ' Disable logging
             EnableDebugConsoleWrite = False
@@ -205,27 +205,27 @@ Partial Friend Class FrmMain
 
             If (isDevicePresent()) Then
                 ' Insert FX3 FW Version
-                vErr = GetFX3Register(0, AVersW)
+                vErr = GetFX3Register(0, fx3VersionMajor)
                 'Insert FX3 VERSION
                 If vErr = ErrorCode.HID_ACK Then
-                    vErr = GetFX3Register(1, AVersX)
+                    vErr = GetFX3Register(1, fx3VersionMinor)
                     If vErr = ErrorCode.HID_ACK Then
-                        AVersY = $"{AVersW}.{AVersX}"
+                        labelText = $"{fx3VersionMajor}.{fx3VersionMinor}"
                     Else
                         AppValid1 = True
                     End If
                 End If
 
                 valid3 = False
-                vErr = GetFX3Register(4, DeviceStatus)   'Insert Device status
+                vErr = GetFX3Register(4, registerValue)   'Insert Device status
                 If vErr = ErrorCode.HID_ACK Then
                     ' Bit 1 of status register 4 clear means the device is not initialised, and
                     ' the note is appended to the version text.
-                    If (DeviceStatus And &H2) = 0 Then
-                        If AVersY = "" Then
-                            AVersY = "Device not initialised"
+                    If (registerValue And &H2) = 0 Then
+                        If labelText = "" Then
+                            labelText = "Device not initialised"
                         Else
-                            AVersY += " (Device not initialised)"
+                            labelText += " (Device not initialised)"
                         End If
                     End If
                 End If
@@ -234,16 +234,16 @@ Partial Friend Class FrmMain
             ' Not Detected".
             If (vErr <> ErrorCode.HID_BUSY) Then
                 'update the lable if no error
-                lblFX3Version.Text = AVersY
+                lblFX3Version.Text = labelText
             End If
 
             ' recheck FPGA version
             vErr = ErrorCode.HID_NO_RESPONSE_OR_INVALID
-            AVersY = "FPGA Not Detected"
-            vErr = GetFX3Register(3, DeviceStatus)
+            labelText = "FPGA Not Detected"
+            vErr = GetFX3Register(3, registerValue)
             ' Register 3 packs the FPGA version as high and low nibbles, and &HFF is taken as no
             ' FPGA. For example, &H35 is shown as 3.5.
-            If vErr = 0 AndAlso DeviceStatus <> &HFF Then
+            If vErr = 0 AndAlso registerValue <> &HFF Then
                 Dim page As Byte = 3
                 Dim address As Byte = 4
                 Dim value As Byte = 0
@@ -263,12 +263,12 @@ Partial Friend Class FrmMain
 
                 ' FpgaVersionX later selects how frame and line rates are read. It stays 0 when no
                 ' FPGA is found.
-                FpgaVersionX = (DeviceStatus And &HF0) >> 4
-                FpgaVersionY = DeviceStatus And &HF
-                AVersY = $"{(DeviceStatus And &HF0) >> 4}.{DeviceStatus And &HF}" & suffix
+                FpgaVersionX = (registerValue And &HF0) >> 4
+                FpgaVersionY = registerValue And &HF
+                labelText = $"{(registerValue And &HF0) >> 4}.{registerValue And &HF}" & suffix
             End If
 
-            lblFPGAVersion.Text = AVersY
+            lblFPGAVersion.Text = labelText
 
             ' recheck application version
             If isDevicePresent() Then
@@ -285,7 +285,7 @@ Partial Friend Class FrmMain
             End If
 
             ' recheck video input format
-            AVersZ = "Device Not Detected"
+            inputText = "Device Not Detected"
             If isDevicePresent() Then
                 If MyHid.DeviceAttributes.ProductID < 9 Then
                     vErr = GetVideoInputI2C(Vid1)
@@ -302,7 +302,7 @@ Partial Friend Class FrmMain
                     ' Versions below 6.14 disable the convert buttons, so 5.20 and 6.13 disable
                     ' while 6.14 and 7.0 enable. If the FX3 version read failed, both parts stay 0
                     ' and the buttons are disabled.
-                    If AVersW < 6 Or (AVersW = 6 And AVersX < 14) Then
+                    If fx3VersionMajor < 6 Or (fx3VersionMajor = 6 And fx3VersionMinor < 14) Then
                         btnCvrt4k.Enabled = False
                         btnCvrtHD.Enabled = False
                     Else
@@ -335,14 +335,14 @@ Partial Friend Class FrmMain
 
                 valid3 = True
                 If Vid1.Locked Then
-                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}"
+                    inputText = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}"
                 Else
-                    AVersZ = "No Input"
+                    inputText = "No Input"
                 End If
                 If Vid2.Locked Then
-                    AVersA = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}"
+                    input2Text = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}"
                 Else
-                    AVersA = "No Input"
+                    input2Text = "No Input"
                 End If
             Else
                 btnFlashModule.Enabled = False
@@ -366,14 +366,14 @@ Partial Friend Class FrmMain
                     If Vid1.Locked Then
                         If GetFrameRateFX3Register(framerate) Then
                             If framerate > 0 Then
-                                AVersZ = AVersZ & $"@{framerate:0.00}"
+                                inputText = inputText & $"@{framerate:0.00}"
                             End If
                         End If
                     End If
                     If Vid2.Locked Then
                         If GetFrameRateFX3Register2(framerate2) Then
                             If framerate2 > 0 Then
-                                AVersA = AVersA & $"@{framerate2:0.00}"
+                                input2Text = input2Text & $"@{framerate2:0.00}"
                             End If
                         End If
                     End If
@@ -381,7 +381,7 @@ Partial Friend Class FrmMain
                     If Vid1.Locked Then
                         If GetFrameRateSPI(Vid1, framerate) Then
                             If framerate > 0 Then
-                                AVersZ = AVersZ & $"@{framerate:0.00}"
+                                inputText = inputText & $"@{framerate:0.00}"
                             End If
                         End If
                     End If
@@ -390,7 +390,7 @@ Partial Friend Class FrmMain
                 'Insert Line Rate
                 Dim LineRate As Double = -1
 
-                AVersY = "Device Not Detected"
+                labelText = "Device Not Detected"
                 ' FPGA majors 3 and 4 use the precise line rate. Major 5 and up, or the listed
                 ' products, read rates from FX3 registers scaled by 1/100.
                 If FpgaVersionX >= 3 AndAlso FpgaVersionX < 5 Then
@@ -403,7 +403,7 @@ Partial Friend Class FrmMain
                                 ' = 25600.00.
                                 Dim freq As Double = 256 / (LineRate * 10.0 ^ -8)
 
-                                AVersY = $"{freq:0.00}"
+                                labelText = $"{freq:0.00}"
 
                                 'do additional processing to determine the TotalLines and frame rate
                                 If Vid1.ActivesPixel = 1920 AndAlso freq < 27000 Then
@@ -411,14 +411,14 @@ Partial Friend Class FrmMain
                                     Vid1.TotalLine = 1125
                                     Vid1.ActiveLinesF0 = 1080
                                     framerate = 23.98
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
+                                    inputText = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
 
                                 ElseIf Vid1.ActivesPixel = 1280 AndAlso freq < 18000 Then
 
                                     Vid1.TotalLine = 750
                                     Vid1.ActiveLinesF0 = 720
                                     framerate = 23.98
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
+                                    inputText = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
                                 End If
 
                             End If
@@ -438,10 +438,10 @@ Partial Friend Class FrmMain
 
                                     ' These frame rate registers hold hundredths, so 5994 is shown
                                     ' as 59.94.
-                                    AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate / 100:0.00}"
+                                    inputText = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate / 100:0.00}"
 
                                     GetLineRatePreciseFX3(LineRate)
-                                    AVersY = $"{LineRate:0.00}"
+                                    labelText = $"{LineRate:0.00}"
 
                                 End If
                             End If
@@ -451,7 +451,7 @@ Partial Friend Class FrmMain
                     If Vid2.Locked Then
                         If GetFrameRateFX32(framerate2) Then
                             If framerate2 > 0 Then
-                                AVersA = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}@{framerate2 / 100:0.00}"
+                                input2Text = $"{Vid2.ActivesPixel}x{Vid2.ActiveLinesF0}@{framerate2 / 100:0.00}"
                             End If
                         End If
                     End If
@@ -460,7 +460,7 @@ Partial Friend Class FrmMain
                     If MyHid.DeviceAttributes.ProductID = 9 _
                         Or MyHid.DeviceAttributes.ProductID = 10 Then
 
-                        AVersZ = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
+                        inputText = $"{Vid1.ActivesPixel}x{Vid1.ActiveLinesF0}@{framerate:0.00}"
 
                     ElseIf GetLineRate(LineRate) Then
 
@@ -468,89 +468,89 @@ Partial Friend Class FrmMain
                             ' Unlike the precise reading above, no factor of 256 is applied here.
                             ' For example, LineRate 3000 gives 1 / 0.00003 = 33333.33.
                             Dim freq As Double = 1 / (LineRate * 10.0 ^ -8)
-                            AVersY = $"{freq:0.00}"
+                            labelText = $"{freq:0.00}"
                         End If
                     End If
 
                 End If
             End If
 
-            lblVideoInputDetection2.Text = AVersA
-            lblVideoInputDetection.Text = AVersZ
+            lblVideoInputDetection2.Text = input2Text
+            lblVideoInputDetection.Text = inputText
 
             ' Overlay positions and UART bytes are read only for product IDs 13, 14, 15 and 20.
             If MyHid.DeviceAttributes.ProductID = 13 _
             Or MyHid.DeviceAttributes.ProductID = 14 _
             Or MyHid.DeviceAttributes.ProductID = 15 Or MyHid.DeviceAttributes.ProductID = 20 Then
-                GetFX3Register(121, PipYA(0))
-                GetFX3Register(122, PipYA(1))
+                GetFX3Register(121, pipBytes(0))
+                GetFX3Register(122, pipBytes(1))
                 ' Registers 121 to 136 hold 16-bit positions as low byte then high byte. For
                 ' example, a low byte of &H20 and a high byte of &H03 give 800.
-                lbxTopPip0.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                lbxTopPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(123, PipYA(0))
-                GetFX3Register(124, PipYA(1))
-                lbyTopPip0.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(123, pipBytes(0))
+                GetFX3Register(124, pipBytes(1))
+                lbyTopPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(125, PipYA(0))
-                GetFX3Register(126, PipYA(1))
-                lbxBotPip0.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(125, pipBytes(0))
+                GetFX3Register(126, pipBytes(1))
+                lbxBotPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(127, PipYA(0))
-                GetFX3Register(128, PipYA(1))
-                lbyBotPip0.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(127, pipBytes(0))
+                GetFX3Register(128, pipBytes(1))
+                lbyBotPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(129, PipYA(0))
-                GetFX3Register(130, PipYA(1))
-                lbxTopPip1.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(129, pipBytes(0))
+                GetFX3Register(130, pipBytes(1))
+                lbxTopPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(131, PipYA(0))
-                GetFX3Register(132, PipYA(1))
-                lbyTopPip1.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(131, pipBytes(0))
+                GetFX3Register(132, pipBytes(1))
+                lbyTopPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(133, PipYA(0))
-                GetFX3Register(134, PipYA(1))
-                lbxBotPip1.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(133, pipBytes(0))
+                GetFX3Register(134, pipBytes(1))
+                lbxBotPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(135, PipYA(0))
-                GetFX3Register(136, PipYA(1))
-                lbyBotPip1.Text = CStr((CType(PipYA(1), UInt16) << 8) + PipYA(0))
+                GetFX3Register(135, pipBytes(0))
+                GetFX3Register(136, pipBytes(1))
+                lbyBotPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
                 ' monitor UART
-                GetFX3Register(104, DeviceStatus)
+                GetFX3Register(104, registerValue)
                 ' Each register from 104 to 119 holds one character, shown as is, and a zero byte
                 ' becomes a NUL character.
-                lblUart0.Text = Chr(DeviceStatus)
-                GetFX3Register(105, DeviceStatus)
-                lblUart1.Text = Chr(DeviceStatus)
-                GetFX3Register(106, DeviceStatus)
-                lblUart2.Text = Chr(DeviceStatus)
-                GetFX3Register(107, DeviceStatus)
-                lblUart3.Text = Chr(DeviceStatus)
-                GetFX3Register(108, DeviceStatus)
-                lblUart4.Text = Chr(DeviceStatus)
-                GetFX3Register(109, DeviceStatus)
-                lblUart5.Text = Chr(DeviceStatus)
-                GetFX3Register(110, DeviceStatus)
-                lblUart6.Text = Chr(DeviceStatus)
-                GetFX3Register(111, DeviceStatus)
-                lblUart7.Text = Chr(DeviceStatus)
-                GetFX3Register(112, DeviceStatus)
-                lblUart8.Text = Chr(DeviceStatus)
-                GetFX3Register(113, DeviceStatus)
-                lblUart9.Text = Chr(DeviceStatus)
-                GetFX3Register(114, DeviceStatus)
-                lblUart10.Text = Chr(DeviceStatus)
-                GetFX3Register(115, DeviceStatus)
-                lblUart11.Text = Chr(DeviceStatus)
-                GetFX3Register(116, DeviceStatus)
-                lblUart12.Text = Chr(DeviceStatus)
-                GetFX3Register(117, DeviceStatus)
-                lblUart13.Text = Chr(DeviceStatus)
-                GetFX3Register(118, DeviceStatus)
-                lblUart14.Text = Chr(DeviceStatus)
-                GetFX3Register(119, DeviceStatus)
-                lblUart15.Text = Chr(DeviceStatus)
+                lblUart0.Text = Chr(registerValue)
+                GetFX3Register(105, registerValue)
+                lblUart1.Text = Chr(registerValue)
+                GetFX3Register(106, registerValue)
+                lblUart2.Text = Chr(registerValue)
+                GetFX3Register(107, registerValue)
+                lblUart3.Text = Chr(registerValue)
+                GetFX3Register(108, registerValue)
+                lblUart4.Text = Chr(registerValue)
+                GetFX3Register(109, registerValue)
+                lblUart5.Text = Chr(registerValue)
+                GetFX3Register(110, registerValue)
+                lblUart6.Text = Chr(registerValue)
+                GetFX3Register(111, registerValue)
+                lblUart7.Text = Chr(registerValue)
+                GetFX3Register(112, registerValue)
+                lblUart8.Text = Chr(registerValue)
+                GetFX3Register(113, registerValue)
+                lblUart9.Text = Chr(registerValue)
+                GetFX3Register(114, registerValue)
+                lblUart10.Text = Chr(registerValue)
+                GetFX3Register(115, registerValue)
+                lblUart11.Text = Chr(registerValue)
+                GetFX3Register(116, registerValue)
+                lblUart12.Text = Chr(registerValue)
+                GetFX3Register(117, registerValue)
+                lblUart13.Text = Chr(registerValue)
+                GetFX3Register(118, registerValue)
+                lblUart14.Text = Chr(registerValue)
+                GetFX3Register(119, registerValue)
+                lblUart15.Text = Chr(registerValue)
 
             End If
 
@@ -559,52 +559,52 @@ Partial Friend Class FrmMain
                 If MyHid.DeviceAttributes.ProductID = 15 _
                     Or MyHid.DeviceAttributes.ProductID = 20 Or MyHid.DeviceAttributes.ProductID = 18 _
                     Or MyHid.DeviceAttributes.ProductID = 19 Or MyHid.DeviceAttributes.ProductID = 21 Then
-                    GetFX3Register(148, bytewise(0))
-                    GetFX3Register(149, bytewise(1))
-                    GetFX3Register(150, bytewise(2))
-                    GetFX3Register(151, bytewise(3))
-                    GetFX3Register(152, bytewise(4))
-                    GetFX3Register(153, bytewise(5))
+                    GetFX3Register(148, macBytes(0))
+                    GetFX3Register(149, macBytes(1))
+                    GetFX3Register(150, macBytes(2))
+                    GetFX3Register(151, macBytes(3))
+                    GetFX3Register(152, macBytes(4))
+                    GetFX3Register(153, macBytes(5))
                     ' The MAC address is shown only when all six bytes are nonzero, while the IP
                     ' address below needs just one nonzero byte. If the test fails, the label
                     ' keeps its earlier text.
-                    If bytewise(0) <> 0 And bytewise(1) <> 0 And bytewise(2) <> 0 And bytewise(3) <> 0 And bytewise(4) <> 0 And bytewise(5) <> 0 Then
-                        lblMacAddress.Text = String.Format("{0:X2}:{1:X2}:{2:X2}:{3:X2}:{4:X2}:{5:X2}", bytewise(0), bytewise(1), bytewise(2), bytewise(3), bytewise(4), bytewise(5))
+                    If macBytes(0) <> 0 And macBytes(1) <> 0 And macBytes(2) <> 0 And macBytes(3) <> 0 And macBytes(4) <> 0 And macBytes(5) <> 0 Then
+                        lblMacAddress.Text = String.Format("{0:X2}:{1:X2}:{2:X2}:{3:X2}:{4:X2}:{5:X2}", macBytes(0), macBytes(1), macBytes(2), macBytes(3), macBytes(4), macBytes(5))
                     End If
                     'Add IP Address
-                    GetFX3Register(144, Bytewise1(0))
-                    GetFX3Register(145, Bytewise1(1))
-                    GetFX3Register(146, Bytewise1(2))
-                    GetFX3Register(147, Bytewise1(3))
-                    If Bytewise1(0) <> 0 Or Bytewise1(1) <> 0 Or Bytewise1(2) <> 0 Or Bytewise1(3) <> 0 Then
-                        lblIpAddress.Text = String.Format("{0}.{1}.{2}.{3}", Bytewise1(0), Bytewise1(1), Bytewise1(2), Bytewise1(3))
+                    GetFX3Register(144, ipBytes(0))
+                    GetFX3Register(145, ipBytes(1))
+                    GetFX3Register(146, ipBytes(2))
+                    GetFX3Register(147, ipBytes(3))
+                    If ipBytes(0) <> 0 Or ipBytes(1) <> 0 Or ipBytes(2) <> 0 Or ipBytes(3) <> 0 Then
+                        lblIpAddress.Text = String.Format("{0}.{1}.{2}.{3}", ipBytes(0), ipBytes(1), ipBytes(2), ipBytes(3))
                     End If
                 End If
             End If
 
 
-            AVersY = "Device Not Detected"
+            labelText = "Device Not Detected"
             If (isDevicePresent()) Then
 
-                vErr = GetFX3Register(12, DeviceStatus)
+                vErr = GetFX3Register(12, registerValue)
 
 
                 If vErr = ErrorCode.HID_ACK Then
                     If MyHid.DeviceAttributes.ProductID = 12 Or MyHid.DeviceAttributes.ProductID = 14 Or MyHid.DeviceAttributes.ProductID = 13 _
                         Or MyHid.DeviceAttributes.ProductID = 15 Or MyHid.DeviceAttributes.ProductID = 20 Then
-                        AVersY = $"{DeviceStatus}"
+                        labelText = $"{registerValue}"
 
                     Else
                         ' With FX3 firmware major below 4, EDID values below 4 are shown as
                         ' "Unknown".
-                        If AVersW < 4 Then
-                            If DeviceStatus >= 4 Then
-                                AVersY = $"{DeviceStatus}"
+                        If fx3VersionMajor < 4 Then
+                            If registerValue >= 4 Then
+                                labelText = $"{registerValue}"
                             Else
-                                AVersY = "Unknown"
+                                labelText = "Unknown"
                             End If
                         Else
-                            AVersY = $"{DeviceStatus}"
+                            labelText = $"{registerValue}"
                         End If
                     End If
 
@@ -612,7 +612,7 @@ Partial Friend Class FrmMain
                     valid4 = True
                 End If
             End If
-            lblEDIDVersion.Text = AVersY
+            lblEDIDVersion.Text = labelText
 
             ' USB PHY and link error counters
             If (isDevicePresent()) Then
@@ -628,8 +628,8 @@ Partial Friend Class FrmMain
         Catch ex As Exception
 
         Finally
-            EnableLog = tmp
-            EnableDebugConsoleWrite = tmp2
+            EnableLog = savedEnableLog
+            EnableDebugConsoleWrite = savedDebugConsoleWrite
             If MyHid IsNot Nothing Then
                 MyHid.EnableLog = lastHidState
 
