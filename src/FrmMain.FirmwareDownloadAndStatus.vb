@@ -243,7 +243,7 @@ Partial Friend Class FrmMain
             vErr = GetFX3Register(3, registerValue)
             ' Register 3 packs the FPGA version as high and low nibbles, and &HFF is taken as no
             ' FPGA. For example, &H35 is shown as 3.5.
-            If vErr = 0 AndAlso registerValue <> &HFF Then
+            If vErr = ErrorCode.HID_ACK AndAlso registerValue <> &HFF Then
                 Dim page As Byte = 3
                 Dim address As Byte = 4
                 Dim value As Byte = 0
