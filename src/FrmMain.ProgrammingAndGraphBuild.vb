@@ -203,19 +203,18 @@ Partial Friend Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Writes &amp;H55 to FPGA register 0 with third argument 1 and then 0, waits 100 ms, and
-    ''' passes the six bytes to SetFX3I2CWrite with &amp;H10 and 1. It returns True whatever the
-    ''' writes report.
+    ''' Writes 1 and then 0 to FPGA register 0/&amp;H55, waits 100 ms, and passes the six bytes to
+    ''' SetFX3I2CWrite with &amp;H10 and 1. It returns True whatever the writes report.
     ''' </summary>
     Public Function ProgramBLE() As Boolean
-        Dim tmpRegAddr As Byte = 0
-        Dim tmpRegValue As Byte = 1
+        Dim page As Byte = 0
+        Dim address As Byte = 1
         Dim _error As HIDCommand.ErrorCode
         Dim tmpByte() As Byte = {&H38, 0, 0, &HC7, &HFF, &H17}
-        tmpRegAddr = 0
-        tmpRegValue = &H55
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 1)
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 0)
+        page = 0
+        address = &H55
+        _error = SetFPGARegister(page, address, 1)
+        _error = SetFPGARegister(page, address, 0)
         Wait(100)
         _error = SetFX3I2CWrite(&H10, 1, tmpByte)
         Return True
@@ -226,11 +225,11 @@ Partial Friend Class FrmMain
     ''' then waits 1 s in four steps for the progress bar and resets the FX3.
     ''' </summary>
     Public Function ProgramSHA() As Boolean
-        Dim tmpRegAddr As Byte = 0
-        Dim tmpRegValue As Byte = 1
+        Dim page As Byte = 0
+        Dim address As Byte = 1
         Dim _error As HIDCommand.ErrorCode
 
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 0)
+        _error = SetFPGARegister(page, address, 0)
         If _error = ErrorCode.HID_ACK Then
         Else
             MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
@@ -238,21 +237,10 @@ Partial Friend Class FrmMain
         End If
 
 
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H60)
+        _error = SetFPGARegister(page, address, &H60)
         If _error = ErrorCode.HID_ACK Then
         Else
 
-            MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
-            Return False
-        End If
-
-        Wait(20)
-
-
-        '---------------------------------------------------------------------------
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H20)
-        If _error = ErrorCode.HID_ACK Then
-        Else
             MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
             Return False
         End If
@@ -261,7 +249,18 @@ Partial Friend Class FrmMain
 
 
         '---------------------------------------------------------------------------
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H30)
+        _error = SetFPGARegister(page, address, &H20)
+        If _error = ErrorCode.HID_ACK Then
+        Else
+            MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
+            Return False
+        End If
+
+        Wait(20)
+
+
+        '---------------------------------------------------------------------------
+        _error = SetFPGARegister(page, address, &H30)
         If _error = ErrorCode.HID_ACK Then
         Else
 
@@ -298,8 +297,8 @@ Partial Friend Class FrmMain
         EnableLog = False
         Try
 
-            Dim tmpRegAddr As Byte = 0
-            Dim tmpRegValue As Byte = 1
+            Dim page As Byte = 0
+            Dim address As Byte = 1
             lblSHAUpdate.Text = "Programming..."
 
             ' The returned flag is not used, since ProgramSHA already shows a message for each
@@ -326,14 +325,14 @@ Partial Friend Class FrmMain
     Private Sub btnVerifySHA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVerifySHA.Click
         Try
 
-            Dim tmpRegAddr As Byte = 3
-            Dim tmpRegValue As Byte = 4
-            Dim Temp As Byte = 0
+            Dim page As Byte = 3
+            Dim address As Byte = 4
+            Dim value As Byte = 0
 
             Dim _error As HIDCommand.ErrorCode
-            _error = GetFPGARegister(tmpRegAddr, tmpRegValue, Temp)
+            _error = GetFPGARegister(page, address, value)
             If _error = ErrorCode.HID_ACK Then
-                If (Temp And 1) Then
+                If (value And 1) Then
                     MsgBox("SHA OK!")
                 Else
                     MsgBox("SHA Failed!")
@@ -573,16 +572,16 @@ Partial Friend Class FrmMain
                     End If
                 End Try
                 EnableControl(False)
-                Dim tmpRegAddr As Byte = 3
-                Dim tmpRegDat As Byte = 4
-                Dim Temp As Byte = 0
+                Dim page As Byte = 3
+                Dim address As Byte = 4
+                Dim value As Byte = 0
 
-                _error = GetFPGARegister(tmpRegAddr, tmpRegDat, Temp)
+                _error = GetFPGARegister(page, address, value)
                 If _error = ErrorCode.HID_ACK Then
                 End If
-                ' If the register read is not acknowledged, Temp stays 0 and the failure message
+                ' If the register read is not acknowledged, value stays 0 and the failure message
                 ' is shown.
-                If (Temp And 1) Then
+                If (value And 1) Then
                     MsgBox("Dongle Programmed!")
                 Else
                     MsgBox("SHA verification Failed!")
