@@ -592,8 +592,7 @@ Partial Friend Class FrmMain
     End Sub
 
     Private Sub cbxCaps_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxCaps.SelectedIndexChanged 'update available framerates
-        Dim Cap = getselectedformat()
-        UpdateFrameRateSelection(Cap)
+        UpdateFrameRateSelection(getselectedformat())
     End Sub
 
     Private Function getselectedformat() As DSVideoGraph.VideoCapabilitiesDef
