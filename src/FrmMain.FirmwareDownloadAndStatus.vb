@@ -205,10 +205,10 @@ Partial Friend Class FrmMain
 
             If (isDevicePresent()) Then
                 ' Insert FX3 FW Version
-                vErr = GetFX3Register(0, fx3VersionMajor)
+                vErr = GetFX3Register(FX3Register.VersionMajor, fx3VersionMajor)
                 'Insert FX3 VERSION
                 If vErr = ErrorCode.HID_ACK Then
-                    vErr = GetFX3Register(1, fx3VersionMinor)
+                    vErr = GetFX3Register(FX3Register.VersionMinor, fx3VersionMinor)
                     If vErr = ErrorCode.HID_ACK Then
                         labelText = $"{fx3VersionMajor}.{fx3VersionMinor}"
                     Else
@@ -217,7 +217,7 @@ Partial Friend Class FrmMain
                 End If
 
                 valid3 = False
-                vErr = GetFX3Register(4, registerValue)   'Insert Device status
+                vErr = GetFX3Register(FX3Register.GeneralRegister, registerValue)   'Insert Device status
                 If vErr = ErrorCode.HID_ACK Then
                     ' Bit 1 of status register 4 clear means the device is not initialised, and
                     ' the note is appended to the version text.
@@ -240,7 +240,7 @@ Partial Friend Class FrmMain
             ' recheck FPGA version
             vErr = ErrorCode.HID_NO_RESPONSE_OR_INVALID
             labelText = "FPGA Not Detected"
-            vErr = GetFX3Register(3, registerValue)
+            vErr = GetFX3Register(FX3Register.FPGAVersion, registerValue)
             ' Register 3 packs the FPGA version as high and low nibbles, and &HFF is taken as no
             ' FPGA. For example, &H35 is shown as 3.5.
             If vErr = ErrorCode.HID_ACK AndAlso registerValue <> &HFF Then
@@ -275,9 +275,9 @@ Partial Friend Class FrmMain
                 ' The application version is read only for product IDs 19 and 21. When all three
                 ' bytes are zero the label keeps its earlier text.
                 If MyHid.DeviceAttributes.ProductID = 19 Or MyHid.DeviceAttributes.ProductID = 21 Then
-                    GetFX3Register(21, AppVersByte(0))
-                    GetFX3Register(22, AppVersByte(1))
-                    GetFX3Register(23, AppVersByte(2))
+                    GetFX3Register(FX3Register.REG_STREAMERAPP_MAJOR, AppVersByte(0))
+                    GetFX3Register(FX3Register.REG_STREAMERAPP_MINOR, AppVersByte(1))
+                    GetFX3Register(FX3Register.REG_STREAMERAPP_BUILD, AppVersByte(2))
                     If AppVersByte(0) <> 0 Or AppVersByte(1) <> 0 Or AppVersByte(2) <> 0 Then
                         lblAppVersion.Text = $"{AppVersByte(0)}.{AppVersByte(1)}.{AppVersByte(2)}"
                     End If
@@ -482,74 +482,74 @@ Partial Friend Class FrmMain
             If MyHid.DeviceAttributes.ProductID = 13 _
             Or MyHid.DeviceAttributes.ProductID = 14 _
             Or MyHid.DeviceAttributes.ProductID = 15 Or MyHid.DeviceAttributes.ProductID = 20 Then
-                GetFX3Register(121, pipBytes(0))
-                GetFX3Register(122, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP0_TOP_PIX_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP0_TOP_PIX_MSB, pipBytes(1))
                 ' Registers 121 to 136 hold 16-bit positions as low byte then high byte. For
                 ' example, a low byte of &H20 and a high byte of &H03 give 800.
                 lbxTopPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(123, pipBytes(0))
-                GetFX3Register(124, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP0_TOP_LINE_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP0_TOP_LINE_MSB, pipBytes(1))
                 lbyTopPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(125, pipBytes(0))
-                GetFX3Register(126, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP0_BOT_PIX_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP0_BOT_PIX_MSB, pipBytes(1))
                 lbxBotPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(127, pipBytes(0))
-                GetFX3Register(128, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP0_BOT_LINE_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP0_BOT_LINE_MSB, pipBytes(1))
                 lbyBotPip0.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(129, pipBytes(0))
-                GetFX3Register(130, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP1_TOP_PIX_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP1_TOP_PIX_MSB, pipBytes(1))
                 lbxTopPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(131, pipBytes(0))
-                GetFX3Register(132, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP1_TOP_LINE_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP1_TOP_LINE_MSB, pipBytes(1))
                 lbyTopPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(133, pipBytes(0))
-                GetFX3Register(134, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP1_BOT_PIX_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP1_BOT_PIX_MSB, pipBytes(1))
                 lbxBotPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
-                GetFX3Register(135, pipBytes(0))
-                GetFX3Register(136, pipBytes(1))
+                GetFX3Register(FX3Register.REG_PIP1_BOT_LINE_LSB, pipBytes(0))
+                GetFX3Register(FX3Register.REG_PIP1_BOT_LINE_MSB, pipBytes(1))
                 lbyBotPip1.Text = CStr((CType(pipBytes(1), UInt16) << 8) + pipBytes(0))
 
                 ' monitor UART
-                GetFX3Register(104, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_0, registerValue)
                 ' Each register from 104 to 119 holds one character, shown as is, and a zero byte
                 ' becomes a NUL character.
                 lblUart0.Text = Chr(registerValue)
-                GetFX3Register(105, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_1, registerValue)
                 lblUart1.Text = Chr(registerValue)
-                GetFX3Register(106, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_2, registerValue)
                 lblUart2.Text = Chr(registerValue)
-                GetFX3Register(107, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_3, registerValue)
                 lblUart3.Text = Chr(registerValue)
-                GetFX3Register(108, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_4, registerValue)
                 lblUart4.Text = Chr(registerValue)
-                GetFX3Register(109, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_5, registerValue)
                 lblUart5.Text = Chr(registerValue)
-                GetFX3Register(110, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_6, registerValue)
                 lblUart6.Text = Chr(registerValue)
-                GetFX3Register(111, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_7, registerValue)
                 lblUart7.Text = Chr(registerValue)
-                GetFX3Register(112, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_8, registerValue)
                 lblUart8.Text = Chr(registerValue)
-                GetFX3Register(113, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_9, registerValue)
                 lblUart9.Text = Chr(registerValue)
-                GetFX3Register(114, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_10, registerValue)
                 lblUart10.Text = Chr(registerValue)
-                GetFX3Register(115, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_11, registerValue)
                 lblUart11.Text = Chr(registerValue)
-                GetFX3Register(116, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_12, registerValue)
                 lblUart12.Text = Chr(registerValue)
-                GetFX3Register(117, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_13, registerValue)
                 lblUart13.Text = Chr(registerValue)
-                GetFX3Register(118, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_14, registerValue)
                 lblUart14.Text = Chr(registerValue)
-                GetFX3Register(119, registerValue)
+                GetFX3Register(FX3Register.REG_UART_BYTE_15, registerValue)
                 lblUart15.Text = Chr(registerValue)
 
             End If
@@ -559,12 +559,12 @@ Partial Friend Class FrmMain
                 If MyHid.DeviceAttributes.ProductID = 15 _
                     Or MyHid.DeviceAttributes.ProductID = 20 Or MyHid.DeviceAttributes.ProductID = 18 _
                     Or MyHid.DeviceAttributes.ProductID = 19 Or MyHid.DeviceAttributes.ProductID = 21 Then
-                    GetFX3Register(148, macBytes(0))
-                    GetFX3Register(149, macBytes(1))
-                    GetFX3Register(150, macBytes(2))
-                    GetFX3Register(151, macBytes(3))
-                    GetFX3Register(152, macBytes(4))
-                    GetFX3Register(153, macBytes(5))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_0, macBytes(0))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_1, macBytes(1))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_2, macBytes(2))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_3, macBytes(3))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_4, macBytes(4))
+                    GetFX3Register(FX3Register.REG_MAC_ADDR_5, macBytes(5))
                     ' The MAC address is shown only when all six bytes are nonzero, while the IP
                     ' address below needs just one nonzero byte. If the test fails, the label
                     ' keeps its earlier text.
@@ -572,10 +572,10 @@ Partial Friend Class FrmMain
                         lblMacAddress.Text = String.Format("{0:X2}:{1:X2}:{2:X2}:{3:X2}:{4:X2}:{5:X2}", macBytes(0), macBytes(1), macBytes(2), macBytes(3), macBytes(4), macBytes(5))
                     End If
                     'Add IP Address
-                    GetFX3Register(144, ipBytes(0))
-                    GetFX3Register(145, ipBytes(1))
-                    GetFX3Register(146, ipBytes(2))
-                    GetFX3Register(147, ipBytes(3))
+                    GetFX3Register(FX3Register.REG_IP_ADDR_0, ipBytes(0))
+                    GetFX3Register(FX3Register.REG_IP_ADDR_1, ipBytes(1))
+                    GetFX3Register(FX3Register.REG_IP_ADDR_2, ipBytes(2))
+                    GetFX3Register(FX3Register.REG_IP_ADDR_3, ipBytes(3))
                     If ipBytes(0) <> 0 Or ipBytes(1) <> 0 Or ipBytes(2) <> 0 Or ipBytes(3) <> 0 Then
                         lblIpAddress.Text = String.Format("{0}.{1}.{2}.{3}", ipBytes(0), ipBytes(1), ipBytes(2), ipBytes(3))
                     End If
@@ -586,7 +586,7 @@ Partial Friend Class FrmMain
             labelText = "Device Not Detected"
             If (isDevicePresent()) Then
 
-                vErr = GetFX3Register(12, registerValue)
+                vErr = GetFX3Register(FX3Register.EDID_VERSION, registerValue)
 
 
                 If vErr = ErrorCode.HID_ACK Then
@@ -650,26 +650,26 @@ Partial Friend Class FrmMain
             ' to 17.
             If (vErr = ErrorCode.HID_ACK) Then
                 ' Video stream locked
-                vErr = GetFX3Register(20, bytes)
+                vErr = GetFX3Register(FX3Register.REG_VIDEO_GENERAL_2, bytes)
                 VideoInput.Locked = bytes And &H1
 
-                vErr = GetFX3Register(14, bytes)
+                vErr = GetFX3Register(FX3Register.REG_WIDTH_MSB_2, bytes)
                 ' Width comes from register 14 (high) and 15 (low), for example &H07 and &H80 give
                 ' 1920. The widening to UInt16 is needed for the 8-bit shift.
                 VideoInput.ActivesPixel = CType((bytes And &HFF), UInt16) << 8
-                vErr = GetFX3Register(15, bytes)
+                vErr = GetFX3Register(FX3Register.REG_WIDTH_LSB_2, bytes)
                 ' Any nonzero code ends the read early, and fields already filled stay set.
                 If vErr Then
                     Return vErr
                 End If
                 VideoInput.ActivesPixel += bytes
 
-                vErr = GetFX3Register(16, bytes)
+                vErr = GetFX3Register(FX3Register.REG_HEIGHT_MSB_2, bytes)
                 If vErr Then
                     Return vErr
                 End If
                 VideoInput.ActiveLinesF0 = CType((bytes And &HFF), UInt16) << 8
-                vErr = GetFX3Register(17, bytes)
+                vErr = GetFX3Register(FX3Register.REG_HEIGHT_LSB_2, bytes)
                 If vErr Then
                     Return vErr
                 End If
@@ -696,25 +696,25 @@ Partial Friend Class FrmMain
 
             If (vErr = ErrorCode.HID_ACK) Then
                 ' Video stream locked
-                vErr = GetFX3Register(11, bytes)
+                vErr = GetFX3Register(FX3Register.REG_VIDEO_GENERAL, bytes)
                 VideoInput.Locked = bytes And &H1
 
-                vErr = GetFX3Register(5, bytes)
+                vErr = GetFX3Register(FX3Register.REG_WIDTH_MSB, bytes)
                 ' Width comes from register 5 (high) and 6 (low), and height from 7 and 8.
                 ' Register 11 bit 0 is the lock flag.
                 VideoInput.ActivesPixel = CType((bytes And &HFF), UInt16) << 8
-                vErr = GetFX3Register(6, bytes)
+                vErr = GetFX3Register(FX3Register.REG_WIDTH_LSB, bytes)
                 If vErr Then
                     Return vErr
                 End If
                 VideoInput.ActivesPixel += bytes
 
-                vErr = GetFX3Register(7, bytes)
+                vErr = GetFX3Register(FX3Register.REG_HEIGHT_MSB, bytes)
                 If vErr Then
                     Return vErr
                 End If
                 VideoInput.ActiveLinesF0 = CType((bytes And &HFF), UInt16) << 8
-                vErr = GetFX3Register(8, bytes)
+                vErr = GetFX3Register(FX3Register.REG_HEIGHT_LSB, bytes)
                 If vErr Then
                     Return vErr
                 End If
