@@ -22,7 +22,7 @@ Partial Friend Class FrmMain
             VideoInput.Locked = 0
 
             '--- GET VideoInput.ActivesPixel
-            _error = GetFX3Register(5, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_WIDTH_MSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 ' The byte is widened to UShort before the shift. A Byte shifted by 8 keeps its
                 ' value, because VB masks the shift count to the operand's width, so the high byte
@@ -33,7 +33,7 @@ Partial Friend Class FrmMain
                 Return _error
             End If
 
-            _error = GetFX3Register(6, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_WIDTH_LSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActivesPixel += tmpRegValue
             Else
@@ -41,21 +41,21 @@ Partial Friend Class FrmMain
             End If
 
             '--- GET VideoInput.ActiveLinesF0
-            _error = GetFX3Register(7, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_HEIGHT_MSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActiveLinesF0 = CUShort(tmpRegValue) << 8
             Else
                 Return _error
             End If
 
-            _error = GetFX3Register(8, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_HEIGHT_LSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActiveLinesF0 += tmpRegValue
             Else
                 Return _error
             End If
 
-            _error = GetFX3Register(11, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_VIDEO_GENERAL, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 ' Only bit 0 of register 11 sets Locked; the other bits are ignored.
                 If (tmpRegValue And &H1) Then
@@ -79,7 +79,7 @@ Partial Friend Class FrmMain
     ''' </summary>
     Private Sub SelectVideoInput(ByVal videoInputNumber As Integer)
         Try
-            SetFX3Register(249, CType(videoInputNumber, Byte))
+            SetFX3Register(FX3Command.FX3_CMD_SET_ANALOG_INPUT, CType(videoInputNumber, Byte))
         Catch ex As Exception
 
         End Try
@@ -178,7 +178,7 @@ Partial Friend Class FrmMain
             Dim _ErrorCode As ErrorCode
             ' Register 252 gets 0 here and 1 in btHIGHPower_Click. Only this handler reports a
             ' write that is not acknowledged.
-            Dim _RegID As Byte = 252
+            Dim _RegID As Byte = FX3Command.FX3_CMD_LOW_POWER
             Dim _RegValue As Byte = 0
 
             _ErrorCode = SetFX3Register(_RegID, _RegValue)
@@ -192,7 +192,7 @@ Partial Friend Class FrmMain
 
     Private Sub btHIGHPower_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            Dim _RegID As Byte = 252
+            Dim _RegID As Byte = FX3Command.FX3_CMD_LOW_POWER
             Dim _RegValue As Byte = 1
 
             SetFX3Register(_RegID, _RegValue)

@@ -756,7 +756,7 @@ Partial Friend Class FrmMain
             Dim value As Byte
 
             ' Register &HFB is written for video; 1 starts and 0 stops.
-            index = &HFB
+            index = HIDCommand.FX3Command.FX3_CMD_SET_DMA_VIDEO
             value = 1 ' Start
 
             ' Set fw register
@@ -777,7 +777,7 @@ Partial Friend Class FrmMain
             Dim index As Byte
             Dim value As Byte
 
-            index = &HFB
+            index = HIDCommand.FX3Command.FX3_CMD_SET_DMA_VIDEO
             value = 0 ' Stop
 
             ' Set fw register
@@ -799,7 +799,7 @@ Partial Friend Class FrmMain
             Dim value As Byte
 
             ' Register &HFA is written for audio; 1 starts and 0 stops.
-            index = &HFA
+            index = HIDCommand.FX3Command.FX3_CMD_SET_DMA_AUDIO
             value = 1 ' Start
 
             ' Set fw register
@@ -820,7 +820,7 @@ Partial Friend Class FrmMain
             Dim index As Byte
             Dim value As Byte
 
-            index = &HFA
+            index = HIDCommand.FX3Command.FX3_CMD_SET_DMA_AUDIO
             value = 0 ' Stop
 
             ' Set fw register
