@@ -490,12 +490,12 @@ Partial Friend Class FrmMain
         ' The external window is sized to the capture resolution, capped to the primary screen.
         If cbxExternalWindow.Checked AndAlso form1 IsNot Nothing Then ' fit external window size with capture  
 
-            Dim x As DSVideoGraph.VideoFormat
+            Dim resolution As DSVideoGraph.VideoFormat
 
-            If graph1 IsNot Nothing AndAlso graph1.GetVideoResolution(x) Then
+            If graph1 IsNot Nothing AndAlso graph1.GetVideoResolution(resolution) Then
 
-                Dim maxwidth As Long = x.Width
-                Dim maxheight As Long = x.Height
+                Dim maxwidth As Long = resolution.Width
+                Dim maxheight As Long = resolution.Height
 
                 ' Each side is clamped separately, so the aspect ratio can change. A 2560x1440
                 ' capture on a 1920x1200 screen gives 1920x1200.
@@ -598,12 +598,12 @@ Partial Friend Class FrmMain
     Private Function getselectedformat() As DSVideoGraph.VideoCapabilitiesDef
 
         If graph1 IsNot Nothing AndAlso graph1.VideoCapabilities IsNot Nothing Then
-            Dim x = cbxCaps.Text
+            Dim capsText = cbxCaps.Text
             For Each cap As DSVideoGraph.VideoCapabilitiesDef In graph1.VideoCapabilities
 
                 ' The text is compared with the label built in updatemenu. A format change on
                 ' either side means no capability matches, and Nothing is returned.
-                If x = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", cap.subTypeName, cap.Width, cap.Height, cap.MinFrameRate, cap.MaxFrameRate) Then
+                If capsText = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", cap.subTypeName, cap.Width, cap.Height, cap.MinFrameRate, cap.MaxFrameRate) Then
                     graph1.SelectedCap = cap
                     ' The typed rate is applied only when it is non-empty and within the
                     ' capability's range. Otherwise the capability keeps its own AvgFrameRate.
@@ -628,10 +628,10 @@ Partial Friend Class FrmMain
     Private Function getselectedformat2() As DSVideoGraph.VideoCapabilitiesDef
 
         If graph2 IsNot Nothing AndAlso graph2.VideoCapabilities IsNot Nothing Then
-            Dim x = cbxCaps2.Text
+            Dim capsText = cbxCaps2.Text
             For Each cap As DSVideoGraph.VideoCapabilitiesDef In graph2.VideoCapabilities
 
-                If x = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", cap.subTypeName, cap.Width, cap.Height, cap.MinFrameRate, cap.MaxFrameRate) Then
+                If capsText = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", cap.subTypeName, cap.Width, cap.Height, cap.MinFrameRate, cap.MaxFrameRate) Then
                     graph2.SelectedCap = cap
                     If cbxFrameRate2.Text <> "" Then
                         'frame rate specified
