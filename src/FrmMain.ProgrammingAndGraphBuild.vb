@@ -22,7 +22,7 @@ Partial Friend Class FrmMain
             VideoInput.Locked = 0
 
             '--- GET VideoInput.ActivesPixel
-            _error = GetFX3Register(5, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_WIDTH_MSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 ' The byte is widened to UShort before the shift. A Byte shifted by 8 keeps its
                 ' value, because VB masks the shift count to the operand's width, so the high byte
@@ -33,7 +33,7 @@ Partial Friend Class FrmMain
                 Return _error
             End If
 
-            _error = GetFX3Register(6, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_WIDTH_LSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActivesPixel += tmpRegValue
             Else
@@ -41,21 +41,21 @@ Partial Friend Class FrmMain
             End If
 
             '--- GET VideoInput.ActiveLinesF0
-            _error = GetFX3Register(7, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_HEIGHT_MSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActiveLinesF0 = CUShort(tmpRegValue) << 8
             Else
                 Return _error
             End If
 
-            _error = GetFX3Register(8, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_HEIGHT_LSB, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 VideoInput.ActiveLinesF0 += tmpRegValue
             Else
                 Return _error
             End If
 
-            _error = GetFX3Register(11, tmpRegValue)
+            _error = GetFX3Register(FX3Register.REG_VIDEO_GENERAL, tmpRegValue)
             If (_error = ErrorCode.HID_ACK) Then
                 ' Only bit 0 of register 11 sets Locked; the other bits are ignored.
                 If (tmpRegValue And &H1) Then
@@ -79,7 +79,7 @@ Partial Friend Class FrmMain
     ''' </summary>
     Private Sub SelectVideoInput(ByVal videoInputNumber As Integer)
         Try
-            SetFX3Register(249, CType(videoInputNumber, Byte))
+            SetFX3Register(FX3Command.FX3_CMD_SET_ANALOG_INPUT, CType(videoInputNumber, Byte))
         Catch ex As Exception
 
         End Try
@@ -178,7 +178,7 @@ Partial Friend Class FrmMain
             Dim _ErrorCode As ErrorCode
             ' Register 252 gets 0 here and 1 in btHIGHPower_Click. Only this handler reports a
             ' write that is not acknowledged.
-            Dim _RegID As Byte = 252
+            Dim _RegID As Byte = FX3Command.FX3_CMD_LOW_POWER
             Dim _RegValue As Byte = 0
 
             _ErrorCode = SetFX3Register(_RegID, _RegValue)
@@ -192,7 +192,7 @@ Partial Friend Class FrmMain
 
     Private Sub btHIGHPower_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Try
-            Dim _RegID As Byte = 252
+            Dim _RegID As Byte = FX3Command.FX3_CMD_LOW_POWER
             Dim _RegValue As Byte = 1
 
             SetFX3Register(_RegID, _RegValue)
@@ -203,19 +203,18 @@ Partial Friend Class FrmMain
     End Sub
 
     ''' <summary>
-    ''' Writes &amp;H55 to FPGA register 0 with third argument 1 and then 0, waits 100 ms, and
-    ''' passes the six bytes to SetFX3I2CWrite with &amp;H10 and 1. It returns True whatever the
-    ''' writes report.
+    ''' Writes 1 and then 0 to FPGA register 0/&amp;H55, waits 100 ms, and passes the six bytes to
+    ''' SetFX3I2CWrite with &amp;H10 and 1. It returns True whatever the writes report.
     ''' </summary>
     Public Function ProgramBLE() As Boolean
-        Dim tmpRegAddr As Byte = 0
-        Dim tmpRegValue As Byte = 1
+        Dim page As Byte = 0
+        Dim address As Byte = 1
         Dim _error As HIDCommand.ErrorCode
         Dim tmpByte() As Byte = {&H38, 0, 0, &HC7, &HFF, &H17}
-        tmpRegAddr = 0
-        tmpRegValue = &H55
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 1)
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 0)
+        page = 0
+        address = &H55
+        _error = SetFPGARegister(page, address, 1)
+        _error = SetFPGARegister(page, address, 0)
         Wait(100)
         _error = SetFX3I2CWrite(&H10, 1, tmpByte)
         Return True
@@ -226,11 +225,11 @@ Partial Friend Class FrmMain
     ''' then waits 1 s in four steps for the progress bar and resets the FX3.
     ''' </summary>
     Public Function ProgramSHA() As Boolean
-        Dim tmpRegAddr As Byte = 0
-        Dim tmpRegValue As Byte = 1
+        Dim page As Byte = 0
+        Dim address As Byte = 1
         Dim _error As HIDCommand.ErrorCode
 
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, 0)
+        _error = SetFPGARegister(page, address, 0)
         If _error = ErrorCode.HID_ACK Then
         Else
             MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
@@ -238,21 +237,10 @@ Partial Friend Class FrmMain
         End If
 
 
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H60)
+        _error = SetFPGARegister(page, address, &H60)
         If _error = ErrorCode.HID_ACK Then
         Else
 
-            MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
-            Return False
-        End If
-
-        Wait(20)
-
-
-        '---------------------------------------------------------------------------
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H20)
-        If _error = ErrorCode.HID_ACK Then
-        Else
             MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
             Return False
         End If
@@ -261,7 +249,18 @@ Partial Friend Class FrmMain
 
 
         '---------------------------------------------------------------------------
-        _error = SetFPGARegister(tmpRegAddr, tmpRegValue, &H30)
+        _error = SetFPGARegister(page, address, &H20)
+        If _error = ErrorCode.HID_ACK Then
+        Else
+            MessageBoxHIDErrorCode(_error, RequestType.Unspecified)
+            Return False
+        End If
+
+        Wait(20)
+
+
+        '---------------------------------------------------------------------------
+        _error = SetFPGARegister(page, address, &H30)
         If _error = ErrorCode.HID_ACK Then
         Else
 
@@ -298,8 +297,8 @@ Partial Friend Class FrmMain
         EnableLog = False
         Try
 
-            Dim tmpRegAddr As Byte = 0
-            Dim tmpRegValue As Byte = 1
+            Dim page As Byte = 0
+            Dim address As Byte = 1
             lblSHAUpdate.Text = "Programming..."
 
             ' The returned flag is not used, since ProgramSHA already shows a message for each
@@ -326,14 +325,14 @@ Partial Friend Class FrmMain
     Private Sub btnVerifySHA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVerifySHA.Click
         Try
 
-            Dim tmpRegAddr As Byte = 3
-            Dim tmpRegValue As Byte = 4
-            Dim Temp As Byte = 0
+            Dim page As Byte = 3
+            Dim address As Byte = 4
+            Dim value As Byte = 0
 
             Dim _error As HIDCommand.ErrorCode
-            _error = GetFPGARegister(tmpRegAddr, tmpRegValue, Temp)
+            _error = GetFPGARegister(page, address, value)
             If _error = ErrorCode.HID_ACK Then
-                If (Temp And 1) Then
+                If (value And 1) Then
                     MsgBox("SHA OK!")
                 Else
                     MsgBox("SHA Failed!")
@@ -573,16 +572,16 @@ Partial Friend Class FrmMain
                     End If
                 End Try
                 EnableControl(False)
-                Dim tmpRegAddr As Byte = 3
-                Dim tmpRegDat As Byte = 4
-                Dim Temp As Byte = 0
+                Dim page As Byte = 3
+                Dim address As Byte = 4
+                Dim value As Byte = 0
 
-                _error = GetFPGARegister(tmpRegAddr, tmpRegDat, Temp)
+                _error = GetFPGARegister(page, address, value)
                 If _error = ErrorCode.HID_ACK Then
                 End If
-                ' If the register read is not acknowledged, Temp stays 0 and the failure message
+                ' If the register read is not acknowledged, value stays 0 and the failure message
                 ' is shown.
-                If (Temp And 1) Then
+                If (value And 1) Then
                     MsgBox("Dongle Programmed!")
                 Else
                     MsgBox("SHA verification Failed!")
