@@ -25,7 +25,7 @@ Partial Class FrmMain
 
     Private Function SendSerialCommand() As HIDCommand.ErrorCode
         Dim bytes As Byte()
-        Dim DataIn As Byte() = New Byte(50) {}
+        Dim DataOut As Byte() = New Byte(50) {}
         Dim Error_Code As HIDCommand.ErrorCode
         Dim i = 0
         Dim bytesToSend As Integer = 50
@@ -37,12 +37,12 @@ Partial Class FrmMain
                 If (bytes.Length - i) < 50 Then
                     bytesToSend = bytes.Length - i
                 End If
-                DataIn = New Byte(bytesToSend - 1) {}
+                DataOut = New Byte(bytesToSend - 1) {}
                 For c = 0 To bytesToSend - 1
-                    DataIn(c) = bytes(c + i)
+                    DataOut(c) = bytes(c + i)
                 Next
                 ' Only the result of the last piece is kept and returned.
-                Error_Code = WriteUart(0, DataIn)
+                Error_Code = WriteUart(0, DataOut)
                 i = i + 50
             End While
         Catch ex As Exception
@@ -106,7 +106,7 @@ Partial Class FrmMain
     Public Sub ProgramApplication(IniFileString As String, device As Byte)
         Dim data As Byte() = New Byte(50) {}
         Dim Error_Code As HIDCommand.ErrorCode
-        Dim i As Integer, deviceType As String
+        Dim i As Integer, reply As String
         Dim ini As IniFileWrapper = Nothing
         Dim count As Integer = 0
         Dim wait As Integer = 100
@@ -125,7 +125,7 @@ Partial Class FrmMain
             data = Encoding.UTF8.GetBytes("q<QUIT>" + vbCrLf)
             Error_Code = WriteUart(0, data)
             ReadUart(0, 50, data)
-            deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
+            reply = System.Text.Encoding.ASCII.GetString(data).ToString()
 
             ' 10000 / wait gives 100 attempts 100 ms apart, about 10 seconds. The loop ends when
             ' the reply shows "syntax error" or "root". On a login prompt it sends "root" and
@@ -135,11 +135,11 @@ Partial Class FrmMain
                 Error_Code = WriteUart(0, data)
                 Time.Wait(wait)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("syntax error")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("syntax error")) Then
                     Exit While
                 End If
-                If (deviceType.Contains("root")) Then
+                If (reply.Contains("root")) Then
                     Exit While
                 End If
                 If (count = ((10000 / wait) - 1)) Then
@@ -147,7 +147,7 @@ Partial Class FrmMain
                     Exit Sub
                 End If
 
-                If (deviceType.Contains("login:") Or deviceType.Contains("Freescale")) Then
+                If (reply.Contains("login:") Or reply.Contains("Freescale")) Then
                     data = Encoding.UTF8.GetBytes("root" + vbCr)
                     Error_Code = WriteUart(0, data)
                     Exit While
@@ -177,8 +177,8 @@ Partial Class FrmMain
                 Error_Code = WriteUart(0, data)
                 Time.Wait(wait)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("Linux")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("Linux")) Then
                     Exit While
                 End If
                 If (count = ((10000 / wait) - 1)) Then
@@ -297,14 +297,14 @@ Partial Class FrmMain
     Public Sub FlashSystem()
         Dim data As Byte() = New Byte(200) {}
         Dim Error_Code As HIDCommand.ErrorCode
-        Dim i As Integer, IsPresent As Byte, deviceType As String
+        Dim i As Integer, IsPresent As Byte, reply As String
         Dim count As Integer = 0
         Dim successTest As Match
         Dim progress As Integer
         Dim progressPrev As Integer
-        ' deadline marks the last uname check, and ticks marks the start. They are kept separate,
-        ' so the final message reports the total time.
-        Dim deadline As UInt64 = Time.GetTickCount()
+        ' lastUnameCheck marks the last uname check, and ticks marks the start. They are kept
+        ' separate, so the final message reports the total time.
+        Dim lastUnameCheck As UInt64 = Time.GetTickCount()
         Dim ticks As UInt64 = Time.GetTickCount()
         Try
             Timer4.Enabled = False
@@ -340,8 +340,8 @@ Partial Class FrmMain
             Error_Code = WriteUart(0, data)
             While (count < 5)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("install_yocto.sh")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("install_yocto.sh")) Then
                     Exit While
                 End If
                 If (count = 4) Then
@@ -366,11 +366,11 @@ Partial Class FrmMain
 
                 My.Application.DoEvents()
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("Yocto installed successfully")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("Yocto installed successfully")) Then
                     Exit While
                 End If
-                successTest = Regex.Match(deviceType, "(\d+) files extracted")
+                successTest = Regex.Match(reply, "(\d+) files extracted")
                 If (successTest.Success) Then
                     ' Progress is scaled against 45000 files. A line reporting 22500 files
                     ' extracted gives 50.
@@ -387,17 +387,17 @@ Partial Class FrmMain
 
                 ' After 10 seconds without the success line, uname is polled. A reply naming
                 ' var-som-mx6 also counts as finished, and the 10-second window then restarts.
-                If ((deadline + 10000) < Time.GetTickCount()) Then
+                If ((lastUnameCheck + 10000) < Time.GetTickCount()) Then
                     data = Encoding.UTF8.GetBytes("uname -a" + vbCr)
                     Error_Code = WriteUart(0, data)
 
                     Time.Wait(200)
                     ReadUart(0, 50, data)
-                    deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                    If (deviceType.Contains("Linux var-som-mx6")) Then
+                    reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                    If (reply.Contains("Linux var-som-mx6")) Then
                         Exit While
                     End If
-                    deadline = Time.GetTickCount()
+                    lastUnameCheck = Time.GetTickCount()
                 End If
 
 
@@ -594,8 +594,8 @@ Partial Class FrmMain
             Dim addrBytes As Byte() = ip.GetAddressBytes()
             Dim intAddr As Integer = BitConverter.ToInt32(addrBytes, 0)
             Dim macbyte As Byte() = New Byte(5) {}
-            Dim t As Integer = macbyte.Length
-            SendARP(intAddr, 0, macbyte, t)
+            Dim macLength As Integer = macbyte.Length
+            SendARP(intAddr, 0, macbyte, macLength)
             macAddr = BitConverter.ToString(macbyte, 0, macbyte.Length)
         Catch ex As Exception
             System.Diagnostics.Debug.Write(ex.Message)
