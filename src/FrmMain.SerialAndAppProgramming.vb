@@ -28,13 +28,13 @@ Partial Class FrmMain
         Dim DataOut As Byte() = New Byte(50) {}
         Dim Error_Code As HIDCommand.ErrorCode
         Dim i = 0
-        Dim bytesToSend As Integer = 50
+        Dim bytesToSend As Integer = HIDCommand.MAXIMUM_UART_WRITE_SIZE
         Try
             bytes = Encoding.UTF8.GetBytes(txtSendBytes.Text + vbCr)
             ' The loop splits the command, with its trailing carriage return, into pieces of at
             ' most 50 bytes. A 120-byte command goes out as 50, 50 and then 20 bytes.
             While (i < bytes.Length)
-                If (bytes.Length - i) < 50 Then
+                If (bytes.Length - i) < HIDCommand.MAXIMUM_UART_WRITE_SIZE Then
                     bytesToSend = bytes.Length - i
                 End If
                 DataOut = New Byte(bytesToSend - 1) {}
@@ -43,7 +43,7 @@ Partial Class FrmMain
                 Next
                 ' Only the result of the last piece is kept and returned.
                 Error_Code = WriteUart(0, DataOut)
-                i = i + 50
+                i = i + HIDCommand.MAXIMUM_UART_WRITE_SIZE
             End While
         Catch ex As Exception
             MsgBox(ex.Message)
