@@ -213,9 +213,9 @@ Partial Class FrmMain
                 Dim value As Byte
                 ' This is a read-modify-write, so only bit &H80 of register 4 changes. The bit is
                 ' set for the file transfers and cleared right after them.
-                GetFX3Register(&H4, value)
+                GetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
                 value = value Or &H80
-                SetFX3Register(&H4, value)
+                SetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
 
                 Time.Wait(wait)
                 ' The file names come from the ini file and are looked up in the ini file's own
@@ -225,7 +225,7 @@ Partial Class FrmMain
                 SendFileByUart(pgsAppUpdate, (path + "\") + ini.EDIDFile, Nothing)
 
                 value = value And Not &H80
-                SetFX3Register(&H4, value)
+                SetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
 
                 'chmod
                 data = Encoding.UTF8.GetBytes(String.Format("/bin/chmod +x {0}", ini.ApplicationFirmwareFile) + vbCr)
@@ -608,7 +608,7 @@ Partial Class FrmMain
         Try
             ' Register 226 takes the values 0 to 3 for inputs 1 to 4. A failed write is ignored
             ' without a message.
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 0)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 0)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -618,7 +618,7 @@ Partial Class FrmMain
 
     Private Sub btnInput2_Click(sender As Object, e As EventArgs) Handles btnInput2.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 1)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 1)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -628,7 +628,7 @@ Partial Class FrmMain
 
     Private Sub btnInput3_Click(sender As Object, e As EventArgs) Handles btnInput3.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 2)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 2)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -638,7 +638,7 @@ Partial Class FrmMain
 
     Private Sub btnInput4_Click(sender As Object, e As EventArgs) Handles btnInput4.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 3)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 3)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -651,10 +651,10 @@ Partial Class FrmMain
         Dim data As Byte() = New Byte(4) {}
         ' The four registers &H90 to &H93 supply the address octets in order, so &H90 is the first
         ' octet.
-        GetFX3Register(&H90, data(0))
-        GetFX3Register(&H91, data(1))
-        GetFX3Register(&H92, data(2))
-        GetFX3Register(&H93, data(3))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_0, data(0))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_1, data(1))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_2, data(2))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_3, data(3))
 
         If (My.Computer.Network.Ping(String.Format("{0}.{1}.{2}.{3}", data(0), data(1), data(2), data(3))) = True) Then
             MsgBox("Server pinged successfully.")
