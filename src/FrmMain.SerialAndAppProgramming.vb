@@ -549,13 +549,10 @@ Partial Class FrmMain
     End Sub
     Private Sub btnGetDescriptor_Click(sender As Object, e As EventArgs) Handles btnGetDescriptor.Click
 
-        Dim descString As String
-
         ' ASCII decoding keeps any zero bytes in the buffer as NUL characters in the text box.
         Dim buffer As Byte() = New Byte(50) {}
         ReadDescriptor(0, 50, buffer)
-        descString = System.Text.Encoding.ASCII.GetString(buffer).ToString()
-        txtDescriptor.Text = descString
+        txtDescriptor.Text = System.Text.Encoding.ASCII.GetString(buffer).ToString()
 
     End Sub
 #End Region
