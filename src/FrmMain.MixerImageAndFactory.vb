@@ -190,7 +190,7 @@ Partial Friend Class FrmMain
             Dim i As Integer
             'Find current selection in capabilities list.
             For i = 0 To caps.Length - 1
-                Dim vc As VideoCapabilitiesDef = CType(caps(i), VideoCapabilitiesDef)
+                Dim vc As VideoCapabilitiesDef = caps(i)
                 ' A capability is found only if cbxCaps2 text matches this exact format. If
                 ' nothing matches, SelectedCap and the frame rate stay as they were.
                 If selText = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", vc.subTypeName, vc.Width, vc.Height, vc.MinFrameRate, vc.MaxFrameRate) Then
@@ -325,7 +325,7 @@ Partial Friend Class FrmMain
                     spiImageWriter.Write(FPGAMetaData(i))
                 Next
                 'jump to the FPGA location
-                spiImageWriter.Seek(CType(FPGAStartAddress + 256UL, UInt64), SeekOrigin.Begin)
+                spiImageWriter.Seek(FPGAStartAddress + 256UL, SeekOrigin.Begin)
 
                 ' The write position is FPGAStartAddress + 256, so bitstream byte 0 lands right
                 ' after the 256-byte header gap.
@@ -349,7 +349,7 @@ Partial Friend Class FrmMain
                 FPGAStartAddress = DeviceInfo.FirstAddressActive
                 ' EDID data goes at its own FirstAddressActive. The offset is taken from
                 ' GetDeviceSPILocation, not from the end of the FPGA data.
-                spiImageWriter.Seek(CType(FPGAStartAddress, UInt64), SeekOrigin.Begin)
+                spiImageWriter.Seek(FPGAStartAddress, SeekOrigin.Begin)
                 For i As Long = 0 To datasize - 1
                     BinData = EDIDImageReader.ReadByte()
                     spiImageWriter.Write(BinData)
