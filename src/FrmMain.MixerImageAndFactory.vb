@@ -57,10 +57,9 @@ Partial Friend Class FrmMain
             TexttoSave(i) = String.Format("{0:X2} : {1:X2}", i, CByte(TexttoSave(i)))
         Next
 
-        Dim myArray() As String = TexttoSave
         Dim path As String = Application.StartupPath() & "\myarray.txt"
         ' The dump always goes to myarray.txt in the startup folder and replaces any earlier file.
-        System.IO.File.WriteAllLines(path, myArray)
+        System.IO.File.WriteAllLines(path, TexttoSave)
     End Sub
 
     Private Sub btnHDMIRxGetRegister2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHDMIRxGetRegister2.Click
@@ -411,9 +410,8 @@ Partial Friend Class FrmMain
         Try
             Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
             Dim Data(1) As Byte
-            Dim xaddr As ULong = addr
             Data(0) = CByte("&H" & txtFlashValue.Text)
-            result = WriteSPIEEPROM(xaddr, Data)
+            result = WriteSPIEEPROM(addr, Data)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -679,8 +677,7 @@ Partial Friend Class FrmMain
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            Dim MS = 3000
-            BaseUtility.Time.Wait(MS)
+            BaseUtility.Time.Wait(3000)
             ResetFX3()
 
 
@@ -701,8 +698,7 @@ Partial Friend Class FrmMain
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            Dim MS = 3000
-            BaseUtility.Time.Wait(MS)
+            BaseUtility.Time.Wait(3000)
             ResetFX3()
 
         Catch ex As Exception
