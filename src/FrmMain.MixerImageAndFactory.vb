@@ -70,13 +70,13 @@ Partial Friend Class FrmMain
             Dim hexChecked As String
             Dim Register As Byte
             Dim selectedMapAddress As Byte
-            Dim EQXData As Byte
+            Dim RegisterValue As Byte
 
             txtHDMIRxValue2.Text = ""
             hexChecked = ""
             Register = 0
             selectedMapAddress = 0
-            EQXData = 0
+            RegisterValue = 0
 
             If Not ValidateHexStringisByte(txtHDMIRxRegister2.Text, hexChecked) Then
                 MsgBox("Error The register must be a valid hexadecimal string from 0x00 to 0xFF")
@@ -86,9 +86,9 @@ Partial Friend Class FrmMain
 
             selectedMapAddress = GetGUISelectedHMDIRxMapAddress2()
 
-            Dim result As HIDCommand.ErrorCode = GetFX3I2CRegister(selectedMapAddress, Register, EQXData)
+            Dim result As HIDCommand.ErrorCode = GetFX3I2CRegister(selectedMapAddress, Register, RegisterValue)
             If result = HIDCommand.ErrorCode.HID_ACK Then
-                txtHDMIRxValue2.Text = String.Format("{0:X2}", EQXData)
+                txtHDMIRxValue2.Text = String.Format("{0:X2}", RegisterValue)
             Else
                 MessageBoxHIDErrorCode(result, RequestType.Unspecified)
             End If
@@ -108,12 +108,12 @@ Partial Friend Class FrmMain
             Dim hexChecked As String
             Dim Register As Byte
             Dim selectedMapAddress As Byte
-            Dim EQXData As Byte
+            Dim RegisterValue As Byte
 
             hexChecked = ""
             Register = 0
             selectedMapAddress = 0
-            EQXData = 0
+            RegisterValue = 0
 
             If Not ValidateHexStringisByte(txtHDMIRxRegister2.Text, hexChecked) Then
                 MsgBox("Error The register must be a valid hexadecimal string from 0x00 to 0xFF")
@@ -125,10 +125,10 @@ Partial Friend Class FrmMain
                 MsgBox("Error The registe valuer must be a valid hexadecimal string from 0x00 to 0xFF")
                 Exit Sub
             End If
-            EQXData = CByte("&H" & hexChecked)
+            RegisterValue = CByte("&H" & hexChecked)
             selectedMapAddress = GetGUISelectedHMDIRxMapAddress2()
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3I2CRegister(selectedMapAddress, Register, EQXData)
+            result = SetFX3I2CRegister(selectedMapAddress, Register, RegisterValue)
             ' On success nothing is shown; only a non-ACK result gives feedback.
             If result = HIDCommand.ErrorCode.HID_ACK Then
             Else
@@ -767,7 +767,7 @@ Partial Friend Class FrmMain
         Try
             Dim Mac_ID As String
             Mac_ID = txtMacId.Text
-            Dim mac_id_legth As UInt16
+            Dim mac_id_value As UInt16
             Dim datacheck(6) As Byte
             Dim hexChecked As String
             Dim val_MacReg As UInt16
@@ -778,9 +778,9 @@ Partial Friend Class FrmMain
                 Exit Sub
             End If
 
-            mac_id_legth = CShort("&H" & hexChecked)
+            mac_id_value = CShort("&H" & hexChecked)
 
-            If mac_id_legth >= 0 And mac_id_legth <= 4095 Then
+            If mac_id_value >= 0 And mac_id_value <= 4095 Then
                 ' Registers 148–151 always get these fixed bytes; only 152 and 153 depend on the
                 ' entered ID.
                 If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(148, &H70)
@@ -790,9 +790,9 @@ Partial Friend Class FrmMain
 
                 ' The top nibble of the ID goes in the low nibble of register 152, with 0xF0
                 ' forced into the high nibble. Example: ID 0xABC gives 152 = 0xFA and 153 = 0xBC.
-                val_MacReg = &HF0 Or (mac_id_legth And &HF00) >> 8
+                val_MacReg = &HF0 Or (mac_id_value And &HF00) >> 8
                 datacheck(4) = val_MacReg
-                val_MacReg = (mac_id_legth And &HFF)
+                val_MacReg = (mac_id_value And &HFF)
                 datacheck(5) = val_MacReg
                 If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(152, datacheck(4))
                 If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(153, datacheck(5))
