@@ -376,7 +376,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' Register 240 is written with 1 here and with 0 by btnEraseConfig. A non-ACK result
             ' and any exception are reported.
-            result = SetFX3Register(240, 1)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -422,7 +422,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(240, 0)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -439,7 +439,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' All layout buttons write register 239; each writes its own value from 0 to 8. A
             ' write that is not acknowledged is reported.
-            result = SetFX3Register(239, 0)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -453,7 +453,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 1)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -467,7 +467,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 2)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -481,7 +481,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 3)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 3)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -495,7 +495,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 4)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 4)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -509,7 +509,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 5)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 5)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -523,7 +523,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 6)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 6)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -537,7 +537,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 7)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 7)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -551,7 +551,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 8)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 8)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -567,7 +567,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' The swap button writes register 238 and, like the layout buttons, reports a write
             ' that is not acknowledged.
-            result = SetFX3Register(238, 2)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_SWAP, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -672,7 +672,7 @@ Partial Friend Class FrmMain
             result = SetFX3Register(101, 1)
             ' This is the same write btnSaveConfig makes, sent after the register 101 value.
             ' A write that is not acknowledged is reported, and the device is then not reset.
-            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -693,7 +693,7 @@ Partial Friend Class FrmMain
 
             ' This matches btnCvrtHD except for the register 101 value, 2 here instead of 1.
             result = SetFX3Register(101, 2)
-            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -783,10 +783,10 @@ Partial Friend Class FrmMain
             If mac_id_value >= 0 And mac_id_value <= 4095 Then
                 ' Registers 148–151 always get these fixed bytes; only 152 and 153 depend on the
                 ' entered ID.
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(148, &H70)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(149, &HB3)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(150, &HD5)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(151, &HE)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_0, &H70)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_1, &HB3)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_2, &HD5)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_3, &HE)
 
                 ' The top nibble of the ID goes in the low nibble of register 152, with 0xF0
                 ' forced into the high nibble. Example: ID 0xABC gives 152 = 0xFA and 153 = 0xBC.
@@ -794,8 +794,8 @@ Partial Friend Class FrmMain
                 datacheck(4) = val_MacReg
                 val_MacReg = (mac_id_value And &HFF)
                 datacheck(5) = val_MacReg
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(152, datacheck(4))
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(153, datacheck(5))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_4, datacheck(4))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_5, datacheck(5))
             Else
                 MsgBox("Mac ID must be >= 0 and < 4096!")
                 Exit Sub
@@ -807,7 +807,7 @@ Partial Friend Class FrmMain
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            SetFX3Register(225, 1)
+            SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_FACTORY, 1)
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
@@ -815,7 +815,7 @@ Partial Friend Class FrmMain
 
 
     Private Sub Button4_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEraseFactory.Click
-        SetFX3Register(225, 0)
+        SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_FACTORY, 0)
     End Sub
 
     Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer4.Tick
