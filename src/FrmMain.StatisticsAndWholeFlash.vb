@@ -427,7 +427,7 @@ Partial Friend Class FrmMain
     End Sub
     Private Sub FastProgramEntireFlash()
         Try
-            Dim ctar As Point = New Point((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2)
+            Dim center As Point = New Point((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2)
 
             Connect()
             txtProgramming.Show()
@@ -442,9 +442,9 @@ Partial Friend Class FrmMain
                 Dim errr As HIDCommand.ErrorCode
                 errr = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
                 Dim addr As ULong = txtFlashAddress.Text()
-                Dim toto As Byte() = New Byte() {0, 0}
+                Dim zeroBytes As Byte() = New Byte() {0, 0}
                 'clear the flash
-                errr = WriteSPIEEPROM(CULng("&H" & 0), toto)
+                errr = WriteSPIEEPROM(CULng("&H" & 0), zeroBytes)
                 SetFX3Register(255, 1)
                 Time.Wait(2000)
             End If
