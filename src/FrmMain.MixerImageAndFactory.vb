@@ -57,10 +57,9 @@ Partial Friend Class FrmMain
             TexttoSave(i) = String.Format("{0:X2} : {1:X2}", i, CByte(TexttoSave(i)))
         Next
 
-        Dim myArray() As String = TexttoSave
         Dim path As String = Application.StartupPath() & "\myarray.txt"
         ' The dump always goes to myarray.txt in the startup folder and replaces any earlier file.
-        System.IO.File.WriteAllLines(path, myArray)
+        System.IO.File.WriteAllLines(path, TexttoSave)
     End Sub
 
     Private Sub btnHDMIRxGetRegister2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHDMIRxGetRegister2.Click
@@ -71,13 +70,13 @@ Partial Friend Class FrmMain
             Dim hexChecked As String
             Dim Register As Byte
             Dim selectedMapAddress As Byte
-            Dim EQXData As Byte
+            Dim RegisterValue As Byte
 
             txtHDMIRxValue2.Text = ""
             hexChecked = ""
             Register = 0
             selectedMapAddress = 0
-            EQXData = 0
+            RegisterValue = 0
 
             If Not ValidateHexStringisByte(txtHDMIRxRegister2.Text, hexChecked) Then
                 MsgBox("Error The register must be a valid hexadecimal string from 0x00 to 0xFF")
@@ -87,9 +86,9 @@ Partial Friend Class FrmMain
 
             selectedMapAddress = GetGUISelectedHMDIRxMapAddress2()
 
-            Dim result As HIDCommand.ErrorCode = GetFX3I2CRegister(selectedMapAddress, Register, EQXData)
+            Dim result As HIDCommand.ErrorCode = GetFX3I2CRegister(selectedMapAddress, Register, RegisterValue)
             If result = HIDCommand.ErrorCode.HID_ACK Then
-                txtHDMIRxValue2.Text = String.Format("{0:X2}", EQXData)
+                txtHDMIRxValue2.Text = String.Format("{0:X2}", RegisterValue)
             Else
                 MessageBoxHIDErrorCode(result, RequestType.Unspecified)
             End If
@@ -109,12 +108,12 @@ Partial Friend Class FrmMain
             Dim hexChecked As String
             Dim Register As Byte
             Dim selectedMapAddress As Byte
-            Dim EQXData As Byte
+            Dim RegisterValue As Byte
 
             hexChecked = ""
             Register = 0
             selectedMapAddress = 0
-            EQXData = 0
+            RegisterValue = 0
 
             If Not ValidateHexStringisByte(txtHDMIRxRegister2.Text, hexChecked) Then
                 MsgBox("Error The register must be a valid hexadecimal string from 0x00 to 0xFF")
@@ -126,10 +125,10 @@ Partial Friend Class FrmMain
                 MsgBox("Error The registe valuer must be a valid hexadecimal string from 0x00 to 0xFF")
                 Exit Sub
             End If
-            EQXData = CByte("&H" & hexChecked)
+            RegisterValue = CByte("&H" & hexChecked)
             selectedMapAddress = GetGUISelectedHMDIRxMapAddress2()
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3I2CRegister(selectedMapAddress, Register, EQXData)
+            result = SetFX3I2CRegister(selectedMapAddress, Register, RegisterValue)
             ' On success nothing is shown; only a non-ACK result gives feedback.
             If result = HIDCommand.ErrorCode.HID_ACK Then
             Else
@@ -190,7 +189,7 @@ Partial Friend Class FrmMain
             Dim i As Integer
             'Find current selection in capabilities list.
             For i = 0 To caps.Length - 1
-                Dim vc As VideoCapabilitiesDef = CType(caps(i), VideoCapabilitiesDef)
+                Dim vc As VideoCapabilitiesDef = caps(i)
                 ' A capability is found only if cbxCaps2 text matches this exact format. If
                 ' nothing matches, SelectedCap and the frame rate stay as they were.
                 If selText = String.Format("{0} {1}x{2} ({3}Hz-{4}Hz)", vc.subTypeName, vc.Width, vc.Height, vc.MinFrameRate, vc.MaxFrameRate) Then
@@ -325,7 +324,7 @@ Partial Friend Class FrmMain
                     spiImageWriter.Write(FPGAMetaData(i))
                 Next
                 'jump to the FPGA location
-                spiImageWriter.Seek(CType(FPGAStartAddress + 256UL, UInt64), SeekOrigin.Begin)
+                spiImageWriter.Seek(FPGAStartAddress + 256UL, SeekOrigin.Begin)
 
                 ' The write position is FPGAStartAddress + 256, so bitstream byte 0 lands right
                 ' after the 256-byte header gap.
@@ -349,7 +348,7 @@ Partial Friend Class FrmMain
                 FPGAStartAddress = DeviceInfo.FirstAddressActive
                 ' EDID data goes at its own FirstAddressActive. The offset is taken from
                 ' GetDeviceSPILocation, not from the end of the FPGA data.
-                spiImageWriter.Seek(CType(FPGAStartAddress, UInt64), SeekOrigin.Begin)
+                spiImageWriter.Seek(FPGAStartAddress, SeekOrigin.Begin)
                 For i As Long = 0 To datasize - 1
                     BinData = EDIDImageReader.ReadByte()
                     spiImageWriter.Write(BinData)
@@ -377,7 +376,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' Register 240 is written with 1 here and with 0 by btnEraseConfig. A non-ACK result
             ' and any exception are reported.
-            result = SetFX3Register(240, 1)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -411,9 +410,8 @@ Partial Friend Class FrmMain
         Try
             Dim addr As ULong = CULng("&H" & txtFlashAddress.Text)
             Dim Data(1) As Byte
-            Dim xaddr As ULong = addr
             Data(0) = CByte("&H" & txtFlashValue.Text)
-            result = WriteSPIEEPROM(xaddr, Data)
+            result = WriteSPIEEPROM(addr, Data)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -424,7 +422,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(240, 0)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -441,7 +439,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' All layout buttons write register 239; each writes its own value from 0 to 8. A
             ' write that is not acknowledged is reported.
-            result = SetFX3Register(239, 0)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 0)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -455,7 +453,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 1)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -469,7 +467,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 2)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -483,7 +481,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 3)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 3)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -497,7 +495,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 4)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 4)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -511,7 +509,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 5)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 5)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -525,7 +523,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 6)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 6)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -539,7 +537,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 7)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 7)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -553,7 +551,7 @@ Partial Friend Class FrmMain
         Try
 
             Dim result As HIDCommand.ErrorCode
-            result = SetFX3Register(239, 8)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_MODE, 8)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -569,7 +567,7 @@ Partial Friend Class FrmMain
             Dim result As HIDCommand.ErrorCode
             ' The swap button writes register 238 and, like the layout buttons, reports a write
             ' that is not acknowledged.
-            result = SetFX3Register(238, 2)
+            result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_PIP_SWAP, 2)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
@@ -674,13 +672,12 @@ Partial Friend Class FrmMain
             result = SetFX3Register(101, 1)
             ' This is the same write btnSaveConfig makes, sent after the register 101 value.
             ' A write that is not acknowledged is reported, and the device is then not reset.
-            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            Dim MS = 3000
-            BaseUtility.Time.Wait(MS)
+            BaseUtility.Time.Wait(3000)
             ResetFX3()
 
 
@@ -696,13 +693,12 @@ Partial Friend Class FrmMain
 
             ' This matches btnCvrtHD except for the register 101 value, 2 here instead of 1.
             result = SetFX3Register(101, 2)
-            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(240, 1)
+            If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_CONFIG, 1)
             If result <> HIDCommand.ErrorCode.HID_ACK Then
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            Dim MS = 3000
-            BaseUtility.Time.Wait(MS)
+            BaseUtility.Time.Wait(3000)
             ResetFX3()
 
         Catch ex As Exception
@@ -771,7 +767,7 @@ Partial Friend Class FrmMain
         Try
             Dim Mac_ID As String
             Mac_ID = txtMacId.Text
-            Dim mac_id_legth As UInt16
+            Dim mac_id_value As UInt16
             Dim datacheck(6) As Byte
             Dim hexChecked As String
             Dim val_MacReg As UInt16
@@ -782,24 +778,24 @@ Partial Friend Class FrmMain
                 Exit Sub
             End If
 
-            mac_id_legth = CShort("&H" & hexChecked)
+            mac_id_value = CShort("&H" & hexChecked)
 
-            If mac_id_legth >= 0 And mac_id_legth <= 4095 Then
+            If mac_id_value >= 0 And mac_id_value <= 4095 Then
                 ' Registers 148–151 always get these fixed bytes; only 152 and 153 depend on the
                 ' entered ID.
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(148, &H70)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(149, &HB3)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(150, &HD5)
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(151, &HE)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_0, &H70)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_1, &HB3)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_2, &HD5)
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_3, &HE)
 
                 ' The top nibble of the ID goes in the low nibble of register 152, with 0xF0
                 ' forced into the high nibble. Example: ID 0xABC gives 152 = 0xFA and 153 = 0xBC.
-                val_MacReg = &HF0 Or (mac_id_legth And &HF00) >> 8
+                val_MacReg = &HF0 Or (mac_id_value And &HF00) >> 8
                 datacheck(4) = val_MacReg
-                val_MacReg = (mac_id_legth And &HFF)
+                val_MacReg = (mac_id_value And &HFF)
                 datacheck(5) = val_MacReg
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(152, datacheck(4))
-                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(153, datacheck(5))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_4, datacheck(4))
+                If result = HIDCommand.ErrorCode.HID_ACK Then result = SetFX3Register(HIDCommand.FX3Register.REG_MAC_ADDR_5, datacheck(5))
             Else
                 MsgBox("Mac ID must be >= 0 and < 4096!")
                 Exit Sub
@@ -811,7 +807,7 @@ Partial Friend Class FrmMain
                 MessageBoxHIDErrorCode(result, RequestType.Write)
                 Exit Sub
             End If
-            SetFX3Register(225, 1)
+            SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_FACTORY, 1)
         Catch ex As Exception
             MsgBox(ex.ToString)
         End Try
@@ -819,7 +815,7 @@ Partial Friend Class FrmMain
 
 
     Private Sub Button4_Click_2(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEraseFactory.Click
-        SetFX3Register(225, 0)
+        SetFX3Register(HIDCommand.FX3Command.FX3_CMD_SAVE_FACTORY, 0)
     End Sub
 
     Private Sub Timer4_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer4.Tick

@@ -25,25 +25,25 @@ Partial Class FrmMain
 
     Private Function SendSerialCommand() As HIDCommand.ErrorCode
         Dim bytes As Byte()
-        Dim DataIn As Byte() = New Byte(50) {}
+        Dim DataOut As Byte() = New Byte(50) {}
         Dim Error_Code As HIDCommand.ErrorCode
         Dim i = 0
-        Dim bytesToSend As Integer = 50
+        Dim bytesToSend As Integer = HIDCommand.MAXIMUM_UART_WRITE_SIZE
         Try
             bytes = Encoding.UTF8.GetBytes(txtSendBytes.Text + vbCr)
             ' The loop splits the command, with its trailing carriage return, into pieces of at
             ' most 50 bytes. A 120-byte command goes out as 50, 50 and then 20 bytes.
             While (i < bytes.Length)
-                If (bytes.Length - i) < 50 Then
+                If (bytes.Length - i) < HIDCommand.MAXIMUM_UART_WRITE_SIZE Then
                     bytesToSend = bytes.Length - i
                 End If
-                DataIn = New Byte(bytesToSend - 1) {}
+                DataOut = New Byte(bytesToSend - 1) {}
                 For c = 0 To bytesToSend - 1
-                    DataIn(c) = bytes(c + i)
+                    DataOut(c) = bytes(c + i)
                 Next
                 ' Only the result of the last piece is kept and returned.
-                Error_Code = WriteUart(0, DataIn)
-                i = i + 50
+                Error_Code = WriteUart(0, DataOut)
+                i = i + HIDCommand.MAXIMUM_UART_WRITE_SIZE
             End While
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -106,7 +106,7 @@ Partial Class FrmMain
     Public Sub ProgramApplication(IniFileString As String, device As Byte)
         Dim data As Byte() = New Byte(50) {}
         Dim Error_Code As HIDCommand.ErrorCode
-        Dim i As Integer, deviceType As String
+        Dim i As Integer, reply As String
         Dim ini As IniFileWrapper = Nothing
         Dim count As Integer = 0
         Dim wait As Integer = 100
@@ -125,7 +125,7 @@ Partial Class FrmMain
             data = Encoding.UTF8.GetBytes("q<QUIT>" + vbCrLf)
             Error_Code = WriteUart(0, data)
             ReadUart(0, 50, data)
-            deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
+            reply = System.Text.Encoding.ASCII.GetString(data).ToString()
 
             ' 10000 / wait gives 100 attempts 100 ms apart, about 10 seconds. The loop ends when
             ' the reply shows "syntax error" or "root". On a login prompt it sends "root" and
@@ -135,11 +135,11 @@ Partial Class FrmMain
                 Error_Code = WriteUart(0, data)
                 Time.Wait(wait)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("syntax error")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("syntax error")) Then
                     Exit While
                 End If
-                If (deviceType.Contains("root")) Then
+                If (reply.Contains("root")) Then
                     Exit While
                 End If
                 If (count = ((10000 / wait) - 1)) Then
@@ -147,7 +147,7 @@ Partial Class FrmMain
                     Exit Sub
                 End If
 
-                If (deviceType.Contains("login:") Or deviceType.Contains("Freescale")) Then
+                If (reply.Contains("login:") Or reply.Contains("Freescale")) Then
                     data = Encoding.UTF8.GetBytes("root" + vbCr)
                     Error_Code = WriteUart(0, data)
                     Exit While
@@ -177,8 +177,8 @@ Partial Class FrmMain
                 Error_Code = WriteUart(0, data)
                 Time.Wait(wait)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("Linux")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("Linux")) Then
                     Exit While
                 End If
                 If (count = ((10000 / wait) - 1)) Then
@@ -213,9 +213,9 @@ Partial Class FrmMain
                 Dim value As Byte
                 ' This is a read-modify-write, so only bit &H80 of register 4 changes. The bit is
                 ' set for the file transfers and cleared right after them.
-                GetFX3Register(&H4, value)
+                GetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
                 value = value Or &H80
-                SetFX3Register(&H4, value)
+                SetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
 
                 Time.Wait(wait)
                 ' The file names come from the ini file and are looked up in the ini file's own
@@ -225,7 +225,7 @@ Partial Class FrmMain
                 SendFileByUart(pgsAppUpdate, (path + "\") + ini.EDIDFile, Nothing)
 
                 value = value And Not &H80
-                SetFX3Register(&H4, value)
+                SetFX3Register(HIDCommand.FX3Register.GeneralRegister, value)
 
                 'chmod
                 data = Encoding.UTF8.GetBytes(String.Format("/bin/chmod +x {0}", ini.ApplicationFirmwareFile) + vbCr)
@@ -297,14 +297,14 @@ Partial Class FrmMain
     Public Sub FlashSystem()
         Dim data As Byte() = New Byte(200) {}
         Dim Error_Code As HIDCommand.ErrorCode
-        Dim i As Integer, IsPresent As Byte, deviceType As String
+        Dim i As Integer, IsPresent As Byte, reply As String
         Dim count As Integer = 0
         Dim successTest As Match
         Dim progress As Integer
         Dim progressPrev As Integer
-        ' deadline marks the last uname check, and ticks marks the start. They are kept separate,
-        ' so the final message reports the total time.
-        Dim deadline As UInt64 = Time.GetTickCount()
+        ' lastUnameCheck marks the last uname check, and ticks marks the start. They are kept
+        ' separate, so the final message reports the total time.
+        Dim lastUnameCheck As UInt64 = Time.GetTickCount()
         Dim ticks As UInt64 = Time.GetTickCount()
         Try
             Timer4.Enabled = False
@@ -340,8 +340,8 @@ Partial Class FrmMain
             Error_Code = WriteUart(0, data)
             While (count < 5)
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("install_yocto.sh")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("install_yocto.sh")) Then
                     Exit While
                 End If
                 If (count = 4) Then
@@ -366,11 +366,11 @@ Partial Class FrmMain
 
                 My.Application.DoEvents()
                 ReadUart(0, 50, data)
-                deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                If (deviceType.Contains("Yocto installed successfully")) Then
+                reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                If (reply.Contains("Yocto installed successfully")) Then
                     Exit While
                 End If
-                successTest = Regex.Match(deviceType, "(\d+) files extracted")
+                successTest = Regex.Match(reply, "(\d+) files extracted")
                 If (successTest.Success) Then
                     ' Progress is scaled against 45000 files. A line reporting 22500 files
                     ' extracted gives 50.
@@ -387,17 +387,17 @@ Partial Class FrmMain
 
                 ' After 10 seconds without the success line, uname is polled. A reply naming
                 ' var-som-mx6 also counts as finished, and the 10-second window then restarts.
-                If ((deadline + 10000) < Time.GetTickCount()) Then
+                If ((lastUnameCheck + 10000) < Time.GetTickCount()) Then
                     data = Encoding.UTF8.GetBytes("uname -a" + vbCr)
                     Error_Code = WriteUart(0, data)
 
                     Time.Wait(200)
                     ReadUart(0, 50, data)
-                    deviceType = System.Text.Encoding.ASCII.GetString(data).ToString()
-                    If (deviceType.Contains("Linux var-som-mx6")) Then
+                    reply = System.Text.Encoding.ASCII.GetString(data).ToString()
+                    If (reply.Contains("Linux var-som-mx6")) Then
                         Exit While
                     End If
-                    deadline = Time.GetTickCount()
+                    lastUnameCheck = Time.GetTickCount()
                 End If
 
 
@@ -549,13 +549,10 @@ Partial Class FrmMain
     End Sub
     Private Sub btnGetDescriptor_Click(sender As Object, e As EventArgs) Handles btnGetDescriptor.Click
 
-        Dim descString As String
-
         ' ASCII decoding keeps any zero bytes in the buffer as NUL characters in the text box.
         Dim buffer As Byte() = New Byte(50) {}
         ReadDescriptor(0, 50, buffer)
-        descString = System.Text.Encoding.ASCII.GetString(buffer).ToString()
-        txtDescriptor.Text = descString
+        txtDescriptor.Text = System.Text.Encoding.ASCII.GetString(buffer).ToString()
 
     End Sub
 #End Region
@@ -594,8 +591,8 @@ Partial Class FrmMain
             Dim addrBytes As Byte() = ip.GetAddressBytes()
             Dim intAddr As Integer = BitConverter.ToInt32(addrBytes, 0)
             Dim macbyte As Byte() = New Byte(5) {}
-            Dim t As Integer = macbyte.Length
-            SendARP(intAddr, 0, macbyte, t)
+            Dim macLength As Integer = macbyte.Length
+            SendARP(intAddr, 0, macbyte, macLength)
             macAddr = BitConverter.ToString(macbyte, 0, macbyte.Length)
         Catch ex As Exception
             System.Diagnostics.Debug.Write(ex.Message)
@@ -608,7 +605,7 @@ Partial Class FrmMain
         Try
             ' Register 226 takes the values 0 to 3 for inputs 1 to 4. A failed write is ignored
             ' without a message.
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 0)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 0)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -618,7 +615,7 @@ Partial Class FrmMain
 
     Private Sub btnInput2_Click(sender As Object, e As EventArgs) Handles btnInput2.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 1)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 1)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -628,7 +625,7 @@ Partial Class FrmMain
 
     Private Sub btnInput3_Click(sender As Object, e As EventArgs) Handles btnInput3.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 2)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 2)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -638,7 +635,7 @@ Partial Class FrmMain
 
     Private Sub btnInput4_Click(sender As Object, e As EventArgs) Handles btnInput4.Click
         Try
-            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(226, 3)
+            Dim Error_Code As HIDCommand.ErrorCode = SetFX3Register(HIDCommand.FX3Command.FX3_CMD_CURRENT_INPUT, 3)
             If Error_Code <> HIDCommand.ErrorCode.HID_ACK Then
                 Exit Sub
             End If
@@ -651,10 +648,10 @@ Partial Class FrmMain
         Dim data As Byte() = New Byte(4) {}
         ' The four registers &H90 to &H93 supply the address octets in order, so &H90 is the first
         ' octet.
-        GetFX3Register(&H90, data(0))
-        GetFX3Register(&H91, data(1))
-        GetFX3Register(&H92, data(2))
-        GetFX3Register(&H93, data(3))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_0, data(0))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_1, data(1))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_2, data(2))
+        GetFX3Register(HIDCommand.FX3Register.REG_IP_ADDR_3, data(3))
 
         If (My.Computer.Network.Ping(String.Format("{0}.{1}.{2}.{3}", data(0), data(1), data(2), data(3))) = True) Then
             MsgBox("Server pinged successfully.")

@@ -306,34 +306,34 @@ Partial Friend Class FrmMain
         txt.Text = cpt
     End Sub
     Private Sub DisplayPhyErrors()
-        GetUSBErrors(&H32, &H33, Me.lbPhyTrainErrs) 'PHY_STAT_TRAIN_ERR_CNT_MSB, PHY_STAT_TRAIN_ERR_CNT_LSB
-        GetUSBErrors(&H34, &H35, Me.lbPhyCrc32Errs) 'PHY_STAT_CRC32_ERR_CNT_MSB, PHY_STAT_CRC32_ERR_CNT_LSB
-        GetUSBErrors(&H36, &H37, Me.lbPhyCrc16Errs) 'PHY_STAT_CRC16_ERR_CNT_MSB, PHY_STAT_CRC16_ERR_CNT_LSB
-        GetUSBErrors(&H38, &H39, Me.lbPhyCrc5Errs) 'PHY_STAT_CRC5_ERR_CNT_MSB, PHY_STAT_CRC5_ERR_CNT_LSB
-        GetUSBErrors(&H3A, &H3B, Me.lbPhyDispErrs) 'PHY_STAT_DISPRTY_ERR_CNT_MSB, PHY_STAT_DISPRTY_ERR_CNT_LSB
-        GetUSBErrors(&H3C, &H3D, Me.lbPhyUfwErrs) 'PHY_STAT_UFW_ERR_CNT_MSB PHY_STAT_UFW_ERR_CNT_LSB
-        GetUSBErrors(&H3E, &H3F, Me.lbPhyOfwErrs) 'PHY_STAT_OFW_ERR_CNT_MSB, PHY_STAT_OFW_ERR_CNT_LSB
-        GetUSBErrors(&H40, &H41, Me.lbPhyDecErrs) 'PHY_STAT_DEC_ERR_CNT_MSB, PHY_STAT_DEC_ERR_CNT_LSB
-        GetUSBErrors(&H2A, &H2B, Me.lblTotalPhyErr) 'PHY_STAT_TOTAL_ERR_CNT_MSB, PHY_STAT_TOTAL_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_TRAIN_MSB, HIDCommand.FX3Register.REG_USB_PHY_TRAIN_LSB, Me.lbPhyTrainErrs) 'PHY_STAT_TRAIN_ERR_CNT_MSB, PHY_STAT_TRAIN_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_CRC32_MSB, HIDCommand.FX3Register.REG_USB_PHY_CRC32_LSB, Me.lbPhyCrc32Errs) 'PHY_STAT_CRC32_ERR_CNT_MSB, PHY_STAT_CRC32_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_CRC16_MSB, HIDCommand.FX3Register.REG_USB_PHY_CRC16_LSB, Me.lbPhyCrc16Errs) 'PHY_STAT_CRC16_ERR_CNT_MSB, PHY_STAT_CRC16_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_CRC5_MSB, HIDCommand.FX3Register.REG_USB_PHY_CRC5_LSB, Me.lbPhyCrc5Errs) 'PHY_STAT_CRC5_ERR_CNT_MSB, PHY_STAT_CRC5_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_DISP_MSB, HIDCommand.FX3Register.REG_USB_PHY_DISP_LSB, Me.lbPhyDispErrs) 'PHY_STAT_DISPRTY_ERR_CNT_MSB, PHY_STAT_DISPRTY_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_UFW_MSB, HIDCommand.FX3Register.REG_USB_PHY_UFW_LSB, Me.lbPhyUfwErrs) 'PHY_STAT_UFW_ERR_CNT_MSB PHY_STAT_UFW_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_OFW_MSB, HIDCommand.FX3Register.REG_USB_PHY_OFW_LSB, Me.lbPhyOfwErrs) 'PHY_STAT_OFW_ERR_CNT_MSB, PHY_STAT_OFW_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_DECODE_MSB, HIDCommand.FX3Register.REG_USB_PHY_DECODE_LSB, Me.lbPhyDecErrs) 'PHY_STAT_DEC_ERR_CNT_MSB, PHY_STAT_DEC_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_PHY_ERR_MSB, HIDCommand.FX3Register.REG_USB_PHY_ERR_LSB, Me.lblTotalPhyErr) 'PHY_STAT_TOTAL_ERR_CNT_MSB, PHY_STAT_TOTAL_ERR_CNT_LSB
     End Sub
 
     Private Sub DisplayLinkErrors()
-        GetUSBErrors(&H42, &H43, Me.lbLink14) 'LNK_STAT_ERR_COUNT_14_MSB, LNK_STAT_ERR_COUNT_14_LSB
-        GetUSBErrors(&H44, &H45, Me.lbLink13) 'LNK_STAT_ERR_COUNT_13_MSB, LNK_STAT_ERR_COUNT_13_LSB
-        GetUSBErrors(&H46, &H47, Me.lbLink12) 'LNK_STAT_ERR_COUNT_12_MSB, LNK_STAT_ERR_COUNT_12_LSB
-        GetUSBErrors(&H48, &H49, Me.lbLink11) 'LNK_STAT_ERR_COUNT_11_MSB, LNK_STAT_ERR_COUNT_11_LSB
-        GetUSBErrors(&H4A, &H4B, Me.lbLink10) 'LNK_STAT_ERR_COUNT_10_MSB, LNK_STAT_ERR_COUNT_10_LSB
-        GetUSBErrors(&H4C, &H4D, Me.lbLink9) 'LNK_STAT_ERR_COUNT_9_MSB, LNK_STAT_ERR_COUNT_9_LSB
-        GetUSBErrors(&H4E, &H4F, Me.lbLink8) 'LNK_STAT_ERR_COUNT_8_MSB, LNK_STAT_ERR_COUNT_8_LSB
-        GetUSBErrors(&H50, &H51, Me.lbLink7) 'LNK_STAT_ERR_COUNT_7_MSB, LNK_STAT_ERR_COUNT_7_LSB
-        GetUSBErrors(&H52, &H53, Me.lbLink6) 'LNK_STAT_ERR_COUNT_6_MSB, LNK_STAT_ERR_COUNT_6_LSB
-        GetUSBErrors(&H54, &H55, Me.lbLink5) 'LNK_STAT_ERR_COUNT_5_MSB, LNK_STAT_ERR_COUNT_5_LSB
-        GetUSBErrors(&H56, &H57, Me.lbLink4) 'LNK_STAT_ERR_COUNT_4_MSB, LNK_STAT_ERR_COUNT_4_LSB
-        GetUSBErrors(&H58, &H59, Me.lbLink3) 'LNK_STAT_ERR_COUNT_3_MSB, LNK_STAT_ERR_COUNT_3_LSB
-        GetUSBErrors(&H5A, &H5B, Me.lbLink2) 'LNK_STAT_ERR_COUNT_2_MSB, LNK_STAT_ERR_COUNT_2_LSB
-        GetUSBErrors(&H5C, &H5D, Me.lbLink1) 'LNK_STAT_ERR_COUNT_1_MSB, LNK_STAT_ERR_COUNT_1_LSB
-        GetUSBErrors(&H5E, &H5F, Me.lbLink0) 'LNK_STAT_ERR_COUNT_0_MSB, LNK_STAT_ERR_COUNT_0_LSB
-        GetUSBErrors(&H2C, &H2D, Me.lblTotalLinkErr) 'LNK_STAT_TOTAL_ERR_CNT_MSB, LNK_STAT_TOTAL_ERR_CNT_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_14_MSB, HIDCommand.FX3Register.REG_USB_LNK_14_LSB, Me.lbLink14) 'LNK_STAT_ERR_COUNT_14_MSB, LNK_STAT_ERR_COUNT_14_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_13_MSB, HIDCommand.FX3Register.REG_USB_LNK_13_LSB, Me.lbLink13) 'LNK_STAT_ERR_COUNT_13_MSB, LNK_STAT_ERR_COUNT_13_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_12_MSB, HIDCommand.FX3Register.REG_USB_LNK_12_LSB, Me.lbLink12) 'LNK_STAT_ERR_COUNT_12_MSB, LNK_STAT_ERR_COUNT_12_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_11_MSB, HIDCommand.FX3Register.REG_USB_LNK_11_LSB, Me.lbLink11) 'LNK_STAT_ERR_COUNT_11_MSB, LNK_STAT_ERR_COUNT_11_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_10_MSB, HIDCommand.FX3Register.REG_USB_LNK_10_LSB, Me.lbLink10) 'LNK_STAT_ERR_COUNT_10_MSB, LNK_STAT_ERR_COUNT_10_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_9_MSB, HIDCommand.FX3Register.REG_USB_LNK_9_LSB, Me.lbLink9) 'LNK_STAT_ERR_COUNT_9_MSB, LNK_STAT_ERR_COUNT_9_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_8_MSB, HIDCommand.FX3Register.REG_USB_LNK_8_LSB, Me.lbLink8) 'LNK_STAT_ERR_COUNT_8_MSB, LNK_STAT_ERR_COUNT_8_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_7_MSB, HIDCommand.FX3Register.REG_USB_LNK_7_LSB, Me.lbLink7) 'LNK_STAT_ERR_COUNT_7_MSB, LNK_STAT_ERR_COUNT_7_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_6_MSB, HIDCommand.FX3Register.REG_USB_LNK_6_LSB, Me.lbLink6) 'LNK_STAT_ERR_COUNT_6_MSB, LNK_STAT_ERR_COUNT_6_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_5_MSB, HIDCommand.FX3Register.REG_USB_LNK_5_LSB, Me.lbLink5) 'LNK_STAT_ERR_COUNT_5_MSB, LNK_STAT_ERR_COUNT_5_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_4_MSB, HIDCommand.FX3Register.REG_USB_LNK_4_LSB, Me.lbLink4) 'LNK_STAT_ERR_COUNT_4_MSB, LNK_STAT_ERR_COUNT_4_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_3_MSB, HIDCommand.FX3Register.REG_USB_LNK_3_LSB, Me.lbLink3) 'LNK_STAT_ERR_COUNT_3_MSB, LNK_STAT_ERR_COUNT_3_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_2_MSB, HIDCommand.FX3Register.REG_USB_LNK_2_LSB, Me.lbLink2) 'LNK_STAT_ERR_COUNT_2_MSB, LNK_STAT_ERR_COUNT_2_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_1_MSB, HIDCommand.FX3Register.REG_USB_LNK_1_LSB, Me.lbLink1) 'LNK_STAT_ERR_COUNT_1_MSB, LNK_STAT_ERR_COUNT_1_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LNK_0_MSB, HIDCommand.FX3Register.REG_USB_LNK_0_LSB, Me.lbLink0) 'LNK_STAT_ERR_COUNT_0_MSB, LNK_STAT_ERR_COUNT_0_LSB
+        GetUSBErrors(HIDCommand.FX3Register.REG_USB_LINK_ERR_MSB, HIDCommand.FX3Register.REG_USB_LINK_ERR_LSB, Me.lblTotalLinkErr) 'LNK_STAT_TOTAL_ERR_CNT_MSB, LNK_STAT_TOTAL_ERR_CNT_LSB
     End Sub
 
 #End Region
@@ -427,7 +427,7 @@ Partial Friend Class FrmMain
     End Sub
     Private Sub FastProgramEntireFlash()
         Try
-            Dim ctar As Point = New Point((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2)
+            Dim center As Point = New Point((Screen.PrimaryScreen.Bounds.Width - Me.Width) / 2, (Screen.PrimaryScreen.Bounds.Height - Me.Height) / 2)
 
             Connect()
             txtProgramming.Show()
@@ -442,9 +442,9 @@ Partial Friend Class FrmMain
                 Dim errr As HIDCommand.ErrorCode
                 errr = HIDCommand.ErrorCode.HID_NO_RESPONSE_OR_INVALID
                 Dim addr As ULong = txtFlashAddress.Text()
-                Dim toto As Byte() = New Byte() {0, 0}
+                Dim zeroBytes As Byte() = New Byte() {0, 0}
                 'clear the flash
-                errr = WriteSPIEEPROM(CULng("&H" & 0), toto)
+                errr = WriteSPIEEPROM(CULng("&H" & 0), zeroBytes)
                 SetFX3Register(255, 1)
                 Time.Wait(2000)
             End If
