@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Jobs 31-34: the Cypress device tree, an image run from the FX3 RAM, an image written to the SPI flash through the
+' The Cypress device tree, an image run from the FX3 RAM, an image written to the SPI flash through the
 ' boot programmer, the entire flash of a product; the checks and error paths of these downloads.
 Public Class BootJobTests
 
@@ -193,7 +193,7 @@ Public Class BootJobTests
     End Sub
 End Class
 
-' Jobs 35-36: the video and audio device lists, the capabilities of the chosen device and the frame rates of the
+' The video and audio device lists, the capabilities of the chosen device and the frame rates of the
 ' chosen capability (UpdateFrameRateSelection), for both inputs; the audio graph and the separate video window.
 Public Class VideoJobTests
 

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Jobs 16-22: the FX3, FPGA (and FPGA2) and EDID regions of the SPI flash, the whole flash, the SHA key, a blank
+' The FX3, FPGA (and FPGA2) and EDID regions of the SPI flash, the whole flash, the SHA key, a blank
 ' device and the built image; the region rules (W25Q16 locations and sizes, the FPGA header) and the verify errors.
 Public Class FlashJobTests
 

@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 Imports System.Threading
 
 ''' <summary>
-''' Jobs 23-30: reset and bootloader, video mixer, factory settings, clock, streamer application,
+''' Reset and bootloader, video mixer, factory settings, clock, streamer application,
 ''' module system, input selection and LAN test, product conversion.
 ''' </summary>
 Public Class ModuleJobTests

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 
 ''' <summary>
-''' Jobs 5-15: status polling and the console in the log, raw HID reports, the serial console, and
+''' Status polling and the console in the log, raw HID reports, the serial console, and
 ''' the register pages: FX3, FPGA, both HDMI receivers, SPI flash byte, SDI, descriptor and the
 ''' register exercise loop.
 ''' </summary>
@@ -368,7 +368,7 @@ Public Class RegisterJobTests
 End Class
 
 ''' <summary>
-''' Rules under jobs 6-14: the hexadecimal checks of the register pages and of the raw report, and
+''' The hexadecimal checks of the register pages and of the raw report, and
 ''' the module's error codes as the form reports them.
 ''' </summary>
 Public Class RegisterRuleTests

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-''' <summary>Jobs 1-4: start behind the login, Cancel at the login, Connect and Disconnect.</summary>
+''' <summary>Start behind the login, Cancel at the login, Connect and Disconnect.</summary>
 Public Class StartTests
     <Fact>
     Public Sub StartShowsMainWindowBehindLogin()
