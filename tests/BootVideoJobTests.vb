@@ -268,7 +268,7 @@ Public Class VideoJobTests
             Return 0
         End Function
         Public Function Run() As Integer Implements DirectShowLib.IMediaControl.Run
-            Return &H80004005
+            Return USB3Debugger.HRESULT.E_FAIL
         End Function
         Public Function Done() As Integer Implements DirectShowLib.IMediaControl.Stop, DirectShowLib.IMediaControl.StopWhenReady
             Return 0
